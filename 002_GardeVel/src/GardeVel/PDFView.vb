@@ -1,0 +1,381 @@
+Namespace GardeVel
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+<System.Drawing.ToolboxBitmap(GetType(PDFView))> _
+<System.ComponentModel.LicenseProvider(GetType(PDFViewLicenseProvider))> _
+Partial Public Class PDFView
+    Inherits System.Windows.Forms.UserControl
+
+    Private Const SCALE_FACTOR As Single = 1.0!
+
+    Private sFile As String
+    Private bFlag1 As Boolean
+    Private sPath As String
+    Private sPassword As String
+    Private iPageTotal As Integer
+    Private iPage As Integer
+    Private iZoomPct As Short
+    Private bFlag2 As Boolean
+    Private bFlag3 As Boolean
+    Private bFlag4 As Boolean
+    Private bFlag5 As Boolean
+    Private bFlag6 As Boolean
+    Private bFlag7 As Boolean
+    Private bFlag8 As Boolean
+    Private bFlag9 As Boolean
+    Private bFlag10 As Boolean
+    Private bFlag11 As Boolean
+    Private bFlag12 As Boolean
+    Private bFlag13 As Boolean
+    Private bFlag14 As Boolean
+    Private bFlag15 As Boolean
+    Private bFlag16 As Boolean
+    Private bFlag17 As Boolean
+    Private bFlag18 As Boolean
+    Private bFlag19 As Boolean
+    Private bFlag20 As Boolean
+    Private bFlag21 As Boolean
+    Private bFlag22 As Boolean
+    Private bFlag23 As Boolean
+    Private bFlag24 As Boolean
+    Private bFlag25 As Boolean
+    Private bFlag26 As Boolean
+    Private bFlag27 As Boolean
+    Private bFlag28 As Boolean
+    Private bFlag29 As Boolean
+    Private bFlag30 As Boolean
+    Private bFlag31 As Boolean
+    Private bFlag32 As Boolean
+    Private bFlag33 As Boolean
+    Private bFlag34 As Boolean
+    Private bFlag35 As Boolean
+    Private sPrintCaption As String
+    Private sSaveCaption As String
+    Private sSaveAsCaption As String
+    Private sDocPropertiesCaption As String
+    Private iReaderVersion As Short
+    Private sTempFile As String
+    Private sValue1 As String
+    Private sValue2 As String
+    Private bFlag36 As Boolean
+    Private bFlag37 As Boolean
+    Private bFlag38 As Boolean
+    Private bFlag39 As Boolean
+
+    ''' <summary>
+    ''' These are Win32 message and command ids passed to SendMessage, PostMessage and GetWindow.
+    ''' </summary>
+    Private Const WM_KEYDOWN As Short = 256
+    Private Const WM_KEYUP As Short = 257
+    Private Const VK_ESCAPE As Short = 27
+    Private Const WM_CHAR As Short = 258
+    Private Const WM_LBUTTONUP As Short = 514
+    Private Const WM_LBUTTONDOWN As Short = 513
+    ''' <summary>
+    ''' Passing -1 to WaitForSingleObject waits with no time-out.
+    ''' </summary>
+    Private Const INFINITE As Integer = -1
+    Private Const GW_CHILD As Short = 5
+    Private Const GW_HWNDFIRST As Short = 0
+    Private Const GW_HWNDNEXT As Short = 2
+    Private Const WM_GETTEXT As Short = 13
+    Private Const WM_GETTEXTLENGTH As Short = 14
+    Private Const WM_SETTEXT As Short = 12
+    Private Const WM_CLOSE As Short = 16
+    Private Const WM_DESTROY As Short = 2
+
+    Public Event DocumentCompleted As DocumentCompletedEventHandler
+    Public Event Navigated As NavigatedEventHandler
+
+    Private Declare Auto Function GetWindowRect Lib "user32" (ByVal hwnd As IntPtr, ByRef lpRect As RECT) As Integer
+    Private Declare Auto Function GetTickCount Lib "kernel32" () As Integer
+    Private Declare Ansi Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
+    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Auto Function SendMessage Lib "user32" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
+    Private Declare Auto Function GetWindowText Lib "user32" (ByVal hwnd As IntPtr, ByVal lpString As String, ByVal cch As Integer) As Integer
+    Private Declare Auto Function GetWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal wCmd As Integer) As IntPtr
+    Private Declare Ansi Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As IntPtr, ByVal lpClassName As String, ByVal nMaxCount As Integer) As Integer
+    Private Declare Auto Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+    Private Declare Auto Function EnableWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal fEnable As Integer) As Integer
+    Private Declare Ansi Sub CleanupUnusedObjects Lib "ole32" Alias "CoFreeUnusedLibraries" ()
+    Private Declare Auto Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As IntPtr, ByVal dwMilliseconds As Integer) As Integer
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+
+        If disposing Then
+
+            If Not WebBrowser1.IsDisposed Then
+                'handle special case where IE is opening modal pws dialog
+                If WebBrowser1.Url IsNot Nothing Then
+                    If WebBrowser1.Url.ToString <> "about:blank" Then
+                        ' The browser is hidden before it is cleared, so the blank page is never
+                        ' shown while the control closes.
+                        WebBrowser1.Visible = False
+                        WebBrowser1.Navigate("about:blank")
+                    End If
+                End If
+                ' The loop pumps messages so the blank navigation can finish, and it has no time
+                ' limit. The browser is disposed only after it reports it is no longer busy.
+                Do Until WebBrowser1.IsBusy = False
+                    Application.DoEvents()
+                Loop
+                ' This asks COM to unload in-process libraries that are no longer in use, before
+                ' the browser itself is disposed.
+                CleanupUnusedObjects()
+                WebBrowser1.Dispose()
+                WebBrowser1 = Nothing
+            End If
+
+            If Not components Is Nothing Then
+
+                components.Dispose()
+
+            End If
+
+        End If
+
+        MyBase.Dispose(disposing)
+
+        ' These deletes sit outside the disposing block, so they also run on the finalizer path.
+        ' Len returns 0 for Nothing, so an unset path skips the file check.
+        If Len(sFile) > 0 AndAlso System.IO.File.Exists(sFile) Then System.IO.File.Delete(sFile)
+        If Len(sTempFile) > 0 AndAlso System.IO.File.Exists(sTempFile) Then System.IO.File.Delete(sTempFile)
+
+    End Sub
+
+#Region " Windows Form Designer generated code "
+
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
+        Me.PictureBox2 = New System.Windows.Forms.PictureBox
+        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser
+        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
+        Me.Timer3 = New System.Windows.Forms.Timer(Me.components)
+        Me.Timer4 = New System.Windows.Forms.Timer(Me.components)
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.PictureBox1.BackColor = System.Drawing.SystemColors.Control
+        Me.PictureBox1.Location = New System.Drawing.Point(324, 0)
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.Size = New System.Drawing.Size(18, 17)
+        Me.PictureBox1.TabIndex = 5
+        Me.PictureBox1.TabStop = False
+        Me.PictureBox1.Visible = False
+        '
+        'PictureBox2
+        '
+        Me.PictureBox2.BackColor = System.Drawing.SystemColors.Control
+        Me.PictureBox2.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox2.Name = "PictureBox2"
+        Me.PictureBox2.Size = New System.Drawing.Size(32, 24)
+        Me.PictureBox2.TabIndex = 4
+        Me.PictureBox2.TabStop = False
+        Me.PictureBox2.Visible = False
+        '
+        'WebBrowser1
+        '
+        Me.WebBrowser1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.WebBrowser1.Location = New System.Drawing.Point(0, 0)
+        Me.WebBrowser1.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.WebBrowser1.Name = "WebBrowser1"
+        Me.WebBrowser1.Size = New System.Drawing.Size(341, 285)
+        Me.WebBrowser1.TabIndex = 3
+        '
+        'Timer1
+        '
+        '
+        'Timer2
+        '
+        '
+        'Timer3
+        '
+        '
+        'Timer4
+        '
+        '
+        'PDFView
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.AliceBlue
+        Me.BackgroundImage = My.Resources.Resources.PDFViewerNet
+        Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.PictureBox2)
+        Me.Controls.Add(Me.WebBrowser1)
+        Me.DoubleBuffered = True
+        Me.Name = "PDFView"
+        Me.Size = New System.Drawing.Size(341, 285)
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    ''' <summary>
+    ''' Timer1 serves print, Timer2 save, Timer3 document properties and Timer4 save-as. The order
+    ''' is not sequential, so match each Enable/Disable pair by timer, not by number.
+    ''' </summary>
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents Timer4 As System.Windows.Forms.Timer
+
+#End Region
+
+    Public Property Path() As String
+        Get
+            Return sPath
+        End Get
+        Set(ByVal value As String)
+            sPath = value
+        End Set
+    End Property
+
+    Public Property Password() As String
+        Get
+            Return sPassword
+        End Get
+        Set(ByVal value As String)
+            sPassword = value
+        End Set
+    End Property
+
+    Public ReadOnly Property Hwnd() As Integer
+        Get
+            ' Reading Handle creates the window handle if it does not exist yet. ToInt32 throws
+            ' OverflowException if the handle does not fit in 32 bits.
+            Return Me.Handle.ToInt32
+        End Get
+    End Property
+
+    Public ReadOnly Property PageTotal() As Integer
+        Get
+            ' The page total is re-read only for reader versions below 8 when bFlag36 is set.
+            ' Otherwise the cached value is returned.
+            If iReaderVersion < 8 AndAlso bFlag36 Then
+                RefreshPageTotal(Me.Handle)
+            End If
+            Return iPageTotal
+        End Get
+    End Property
+
+    Public ReadOnly Property Page() As Integer
+        Get
+            ' Each read queries the viewer again, so repeated reads of Page or ZoomPct each cost a
+            ' refresh.
+            RefreshPage(Me.Handle)
+            Return iPage
+        End Get
+    End Property
+
+    Public ReadOnly Property ReaderVersion() As Short
+        Get
+            Return iReaderVersion
+        End Get
+    End Property
+
+    Public ReadOnly Property ZoomPct() As Short
+        Get
+            RefreshZoomPct(Me.Handle)
+            Return iZoomPct
+        End Get
+    End Property
+
+    Public Sub DisablePrintDialog()
+        DisablePrintDialog("Print")
+    End Sub
+
+    Public Sub DisablePrintDialog(ByVal strWindowCaption As String)
+        ' VB string equality treats Nothing as equal to String.Empty, so a Nothing caption also
+        ' gets the default.
+        If strWindowCaption = String.Empty Then
+            strWindowCaption = "Print"
+        End If
+        sPrintCaption = strWindowCaption
+        ' Calling this again replaces the caption and leaves the timer running. EnablePrintDialog
+        ' stops the timer but keeps the stored caption.
+        Timer1.Enabled = True
+    End Sub
+
+    Public Sub DisableSaveDialog()
+        ' Reader versions 4 and 11, or bFlag37, use "Save As" as the save caption. Every other
+        ' version uses "Save a Copy".
+        If iReaderVersion = 4 Or iReaderVersion = 11 Or bFlag37 Then
+            DisableSaveDialog("Save As")
+        Else
+            DisableSaveDialog("Save a Copy")
+        End If
+    End Sub
+
+    Public Sub DisableSaveDialog(ByVal strWindowCaption As String)
+        If strWindowCaption = String.Empty Then
+            ' The empty-caption default repeats the version rule in DisableSaveDialog(), so both
+            ' overloads choose the same caption.
+            If iReaderVersion = 4 Or iReaderVersion = 11 Or bFlag37 Then
+                strWindowCaption = "Save As"
+            Else
+                strWindowCaption = "Save a Copy"
+            End If
+        End If
+        sSaveCaption = strWindowCaption
+        Timer2.Enabled = True
+    End Sub
+
+    Public Sub DisableSaveAsDialog()
+        DisableSaveAsDialog("Save As")
+    End Sub
+
+    Public Sub DisableSaveAsDialog(ByVal strWindowCaption As String)
+        If strWindowCaption = String.Empty Then
+            strWindowCaption = "Save As"
+        End If
+        sSaveAsCaption = strWindowCaption
+        Timer4.Enabled = True
+    End Sub
+
+    Public Sub DisableDocumentPropertiesDialog()
+        DisableDocumentPropertiesDialog("Document Properties")
+    End Sub
+
+    Public Sub DisableDocumentPropertiesDialog(ByVal strWindowCaption As String)
+        If strWindowCaption = String.Empty Then
+            strWindowCaption = "Document Properties"
+        End If
+        sDocPropertiesCaption = strWindowCaption
+        Timer3.Enabled = True
+    End Sub
+
+    Public Sub EnablePrintDialog()
+        Timer1.Enabled = False
+    End Sub
+
+    Public Sub EnableSaveDialog()
+        Timer2.Enabled = False
+    End Sub
+
+    Public Sub EnableSaveAsDialog()
+        Timer4.Enabled = False
+    End Sub
+
+    Public Sub EnableDocumentPropertiesDialog()
+        Timer3.Enabled = False
+    End Sub
+
+End Class
+End Namespace
