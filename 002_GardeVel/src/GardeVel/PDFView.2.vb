@@ -12,15 +12,15 @@ Partial Public Class PDFView
 
         ' The browser stays hidden, with the blocker over the same rectangle, until the toolbar
         ' and tab settings have been reapplied.
-        PdfBrowser().Visible = False
+        WebBrowser1.Visible = False
         Me.BackColor = Color.FromName(StringData.StringTable.GetString(2724))
 
         If m_BlockMouse Then
-            MouseBlocker().Top = PdfBrowser().Top
-            MouseBlocker().Left = PdfBrowser().Left
-            MouseBlocker().Height = PdfBrowser().Height
-            MouseBlocker().Width = PdfBrowser().Width
-            MouseBlocker().Visible = True
+            PictureBox2.Top = WebBrowser1.Top
+            PictureBox2.Left = WebBrowser1.Left
+            PictureBox2.Height = WebBrowser1.Height
+            PictureBox2.Width = WebBrowser1.Width
+            PictureBox2.Visible = True
         End If
 
         If Trim(m_WatchText) <> "" Then
@@ -33,12 +33,12 @@ Partial Public Class PDFView
         ' A document opened from a stream only exists as the temp copy, so that copy is preferred
         ' over m_Path while it is still on disk.
         If (Len(m_TempOpenFile) <> 0) AndAlso (File.Exists(m_TempOpenFile)) Then
-            PdfBrowser.Navigate(m_TempOpenFile)
+            WebBrowser1.Navigate(m_TempOpenFile)
         Else
-            PdfBrowser.Navigate(m_Path)
+            WebBrowser1.Navigate(m_Path)
         End If
 
-        Do While PdfBrowser().IsBusy
+        Do While WebBrowser1.IsBusy
             Application.DoEvents()
         Loop
 
@@ -60,7 +60,7 @@ Partial Public Class PDFView
             CloseTabs(m_TabClass)
         End If
 
-        If m_InitialPageViewDisabled Then
+        If _is_page_view_disabled Then
             DisablePageView()
         End If
 
@@ -92,9 +92,9 @@ Partial Public Class PDFView
                 DisableCommentAndMarkupToolbar()
             End If
 
-            If m_LaunchDocReserve Then
+            If _is_launch_document_toolbar_closed Then
                 CloseLaunchDocumentToolbar()
-            ElseIf m_LaunchDocReserve2 Then
+            ElseIf _is_launch_document_toolbar_disabled Then
                 DisableLaunchDocumentToolbar()
             End If
 
@@ -116,92 +116,92 @@ Partial Public Class PDFView
                 DisableDocumentOptionsToolbar()
             End If
 
-            If m_LinksReserve Then
+            If _is_links_toolbar_closed Then
                 CloseLinksToolbar()
-            ElseIf m_LinksReserve2 Then
+            ElseIf _is_links_toolbar_disabled Then
                 DisableLinksToolbar()
             End If
 
-            If m_MeasuringReserve Then
+            If _is_measuring_toolbar_closed Then
                 CloseMeasuringToolbar()
-            ElseIf m_MeasuringReserve2 Then
+            ElseIf _is_measuring_toolbar_disabled Then
                 DisableMeasuringToolbar()
             End If
 
             If m_FindReserve Then
                 CloseFindToolbar()
-            ElseIf m_FindReserve2 Then
+            ElseIf _is_find_toolbar_disabled Then
                 DisableFindToolbar()
             End If
 
             If m_ZoomReserve Then
                 CloseZoomToolbar()
-            ElseIf m_ZoomReserve2 Then
+            ElseIf _is_zoom_toolbar_disabled Then
                 DisableZoomToolbar()
             End If
 
             If m_StandardReserve Then
                 CloseStandardToolbar()
-            ElseIf m_StandardReserve2 Then
+            ElseIf _is_standard_toolbar_disabled Then
                 DisableStandardToolbar()
             End If
 
             If m_RotateReserve Then
                 CloseRotateViewToolbar()
-            ElseIf m_RotateReserve2 Then
+            ElseIf _is_rotate_view_toolbar_disabled Then
                 Call DisableRotateViewToolbar()
             End If
         End If
 
-        MouseBlocker().Visible = False
-        PdfBrowser().Visible = True
+        PictureBox2.Visible = False
+        WebBrowser1.Visible = True
     End Sub
 
     Public Sub GoPrevious()
         On Error Resume Next
 
         ' Errors are ignored, so calling this with no history does nothing.
-        PdfBrowser().GoBack()
+        WebBrowser1.GoBack()
     End Sub
 
     Public Sub GoNext()
         On Error Resume Next
 
-        PdfBrowser().GoForward()
+        WebBrowser1.GoForward()
     End Sub
 
     Public Overrides Sub Refresh()
         On Error Resume Next
 
         MyBase.Refresh()
-        PdfBrowser().Refresh()
+        WebBrowser1.Refresh()
     End Sub
 
     Public Sub UnloadPDF()
         On Error Resume Next
 
-        PdfBrowser().Visible = False
+        WebBrowser1.Visible = False
 
         If m_BlockMouse Then
-            MouseBlocker().Top = PdfBrowser().Top
-            MouseBlocker().Left = PdfBrowser().Left
-            MouseBlocker().Height = PdfBrowser().Height
-            MouseBlocker().Width = PdfBrowser().Width
-            MouseBlocker().Visible = True
+            PictureBox2.Top = WebBrowser1.Top
+            PictureBox2.Left = WebBrowser1.Left
+            PictureBox2.Height = WebBrowser1.Height
+            PictureBox2.Width = WebBrowser1.Width
+            PictureBox2.Visible = True
         End If
 
         ' Navigating to an empty string releases the document, so the temp file can be deleted
         ' after the wait below.
-        PdfBrowser().Navigate("")
-        Do While PdfBrowser().IsBusy
+        WebBrowser1.Navigate("")
+        Do While WebBrowser1.IsBusy
             Application.DoEvents()
         Loop
         ' Page count, last page and last zoom are reset so nothing from the unloaded document
         ' carries over.
         SetZoomFactor(1)
         m_TotalPDFPages = 0
-        m_LastUsedPDFPage = 0
-        m_LastSetZoomPct = 0
+        iPage = 0
+        iZoomPct = 0
         If (Len(m_TempOpenFile) <> 0) Then
             If File.Exists(m_TempOpenFile) Then
                 File.Delete(m_TempOpenFile)
@@ -212,7 +212,7 @@ Partial Public Class PDFView
 
     Public Sub StopOpening()
         On Error Resume Next
-        PdfBrowser().Stop()
+        WebBrowser1.Stop()
     End Sub
 
     Public Function PrintPDF() As Boolean
@@ -335,14 +335,14 @@ Partial Public Class PDFView
             End If
         End If
 
-        PdfBrowser().Visible = False
+        WebBrowser1.Visible = False
 
         If m_BlockMouse Then
-            MouseBlocker().Top = PdfBrowser().Top
-            MouseBlocker().Left = PdfBrowser().Left
-            MouseBlocker().Height = PdfBrowser().Height
-            MouseBlocker().Width = PdfBrowser().Width
-            MouseBlocker().Visible = True
+            PictureBox2.Top = WebBrowser1.Top
+            PictureBox2.Left = WebBrowser1.Left
+            PictureBox2.Height = WebBrowser1.Height
+            PictureBox2.Width = WebBrowser1.Width
+            PictureBox2.Visible = True
         End If
 
         Application.DoEvents()
@@ -355,7 +355,7 @@ Partial Public Class PDFView
             sw.Start()
         End If
 
-        PdfBrowser.Navigate(strPath)
+        WebBrowser1.Navigate(strPath)
 
         ' On Error Resume Next swallows a failed Navigate, so Err is the only sign of it.
         If Err.Number <> 0 Then
@@ -363,7 +363,7 @@ Partial Public Class PDFView
             Exit Function
         End If
 
-        Do While PdfBrowser().IsBusy
+        Do While WebBrowser1.IsBusy
             Application.DoEvents()
         Loop
 
@@ -376,9 +376,9 @@ Partial Public Class PDFView
         m_Path = strPath
         ' The browser is disabled while page, zoom and toolbar changes are sent, and enabled again
         ' only on success.
-        PdfBrowser().Enabled = False
-        PdfBrowser().Visible = True
-        Toolbar().Visible = False
+        WebBrowser1.Enabled = False
+        WebBrowser1.Visible = True
+        PictureBox1.Visible = False
 
         If intPageNumber > 0 Then SetPageNo(intPageNumber)
         If shtZoomPercentage > 0 Then SetZoomPct(shtZoomPercentage)
@@ -393,7 +393,7 @@ Partial Public Class PDFView
         m_TabClass = False
         m_InitialToolbarClosed = blnCloseToolbar
         m_InitialToolbarDisabled = blnDisableToolbar
-        MouseBlocker().Visible = False
+        PictureBox2.Visible = False
 
         ' A file opened by path replaces any earlier stream copy. The copy is deleted only after
         ' the new document has loaded.
@@ -404,7 +404,7 @@ Partial Public Class PDFView
             m_TempOpenFile = ""
         End If
 
-        PdfBrowser().Enabled = True
+        WebBrowser1.Enabled = True
         OpenPDF = True
     End Function
 
@@ -442,7 +442,7 @@ Partial Public Class PDFView
         Dim BinR As BinaryReader
         Dim BinW As BinaryWriter
 
-        m_TempOpenFile = m_TempFolder & GetTempName() & StringData.StringTable.GetString(2904)
+        m_TempOpenFile = m_TempFolder & RandomFileName() & StringData.StringTable.GetString(2904)
         FileStream = File.Create(m_TempOpenFile)
         BinR = New BinaryReader(SourceStream)
         BinW = New BinaryWriter(FileStream)
@@ -467,14 +467,14 @@ Partial Public Class PDFView
             End If
         End If
 
-        PdfBrowser().Visible = False
+        WebBrowser1.Visible = False
 
         If m_BlockMouse Then
-            MouseBlocker().Top = PdfBrowser().Top
-            MouseBlocker().Left = PdfBrowser().Left
-            MouseBlocker().Height = PdfBrowser().Height
-            MouseBlocker().Width = PdfBrowser().Width
-            MouseBlocker().Visible = True
+            PictureBox2.Top = WebBrowser1.Top
+            PictureBox2.Left = WebBrowser1.Left
+            PictureBox2.Height = WebBrowser1.Height
+            PictureBox2.Width = WebBrowser1.Width
+            PictureBox2.Visible = True
         End If
 
         Application.DoEvents()
@@ -485,14 +485,14 @@ Partial Public Class PDFView
             Domino.Start()
         End If
 
-        PdfBrowser.Navigate(m_TempOpenFile)
+        WebBrowser1.Navigate(m_TempOpenFile)
 
         If Err.Number <> 0 Then
             OpenPDF = False
             Exit Function
         End If
 
-        Do While PdfBrowser().IsBusy
+        Do While WebBrowser1.IsBusy
             Application.DoEvents()
         Loop
 
@@ -505,9 +505,9 @@ Partial Public Class PDFView
         ' m_Path holds a fixed table value instead of the temp file name. GoHome and UnloadPDF
         ' rely on m_TempOpenFile to find the real file.
         m_Path = StringData.StringTable.GetString(2940)
-        PdfBrowser().Enabled = False
-        PdfBrowser().Visible = True
-        Toolbar().Visible = False
+        WebBrowser1.Enabled = False
+        WebBrowser1.Visible = True
+        PictureBox1.Visible = False
 
         If intPageNumber > 0 Then SetPageNo(intPageNumber)
         If shtZoomPercentage > 0 Then SetZoomPct(shtZoomPercentage)
@@ -520,9 +520,9 @@ Partial Public Class PDFView
         m_TabClass = False
         m_InitialToolbarClosed = blnCloseToolbar
         m_InitialToolbarDisabled = blnDisableToolbar
-        MouseBlocker().Visible = False
+        PictureBox2.Visible = False
 
-        PdfBrowser().Enabled = True
+        WebBrowser1.Enabled = True
         OpenPDF = True
     End Function
 
@@ -531,7 +531,7 @@ Partial Public Class PDFView
     ''' Setting ScanState.Completed is what ends the wait loops in SetZoomPct, SetPageNo and
     ''' DisableToolbar.
     ''' </summary>
-    Private Function ScanWindows(ByRef hWndParent As IntPtr) As String
+    Private Function GetStatus(ByRef hWndParent As IntPtr) As String
         On Error Resume Next
         Const MaximumLength As Short = 256
         Dim nRet As Integer
@@ -557,25 +557,25 @@ Partial Public Class PDFView
 
         If strBuffer = StringData.StringTable.GetString(2970) Then
             m_IsNewVersion = True
-            WindowScanning.ScanState.Completed = True
+            modGlobals.IsDocumentReady = True
             Return StringData.StringTable.GetString(3018)
 
         Else
             If strBuffer = StringData.StringTable.GetString(3024) AndAlso ThreeD = StringData.StringTable.GetString(3048) Then
                 SearchingProgress = True
-                WindowScanning.ScanState.Completed = True
+                modGlobals.IsDocumentReady = True
                 Return ThreeD
             End If
 
             ' For reader versions above 8, the matching title must be seen five times before the
             ' scan counts as complete. The counter goes back to zero so the next scan starts
             ' counting again.
-            If m_ReaderVersion > 8 Then
+            If iReaderVersion > 8 Then
                 If strBuffer = StringData.StringTable.GetString(3084) Then
                     m_MatchCount = m_MatchCount + 1
                     If m_MatchCount = 5 Then
                         m_MatchCount = 0
-                        WindowScanning.ScanState.Completed = True
+                        modGlobals.IsDocumentReady = True
                         m_BlockMouse = True
                         Return ThreeD
                     End If
@@ -584,10 +584,10 @@ Partial Public Class PDFView
 
                 ' Completed and m_BlockMouse are set on a title match even when the class text
                 ' does not match. In that case the scan still goes on to the children.
-                WindowScanning.ScanState.Completed = True
+                modGlobals.IsDocumentReady = True
                 m_BlockMouse = True
 
-                Select Case m_ReaderVersion
+                Select Case iReaderVersion
                     Case 8
                         If ThreeD = StringData.StringTable.GetString(3120) Then
                             Return ThreeD
@@ -624,7 +624,7 @@ Partial Public Class PDFView
         End While
 
         For iCounter = 1 To intChildren
-            strText = ScanWindows(hWndChildren(iCounter))
+            strText = GetStatus(hWndChildren(iCounter))
             strText = Trim(strText)
             ' The first child that yields non-empty text stops the search, so later siblings are
             ' not scanned.
@@ -640,20 +640,20 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim lngR As Integer
         Dim strText As String
-        If m_ReaderVersion > 7 Then
+        If iReaderVersion > 7 Then
             ' Completed is cleared before the loop so a result left from an earlier scan cannot
             ' end this wait early. It is cleared again afterwards for the next caller.
-            WindowScanning.ScanState.Completed = False
-            Do While WindowScanning.ScanState.Completed = False
+            modGlobals.IsDocumentReady = False
+            Do While modGlobals.IsDocumentReady = False
                 ' DoEvents keeps the reader's windows processing messages while the scan is
                 ' repeated.
                 Application.DoEvents()
-                strText = ScanWindows(Me.Handle)
+                strText = GetStatus(Me.Handle)
             Loop
-            WindowScanning.ScanState.Completed = False
+            modGlobals.IsDocumentReady = False
         End If
 
-        lngR = SendZoom(Me.Handle, shtPercentage)
+        lngR = SetStartPageAtDot(Me.Handle, shtPercentage)
     End Sub
 
     Public Sub NextPage()
@@ -694,14 +694,14 @@ Partial Public Class PDFView
 
         ' The reader's windows must be found again before every page change, because the target
         ' handle can change after a reload.
-        WindowScanning.ScanState.Completed = False
-        Do While WindowScanning.ScanState.Completed = False
+        modGlobals.IsDocumentReady = False
+        Do While modGlobals.IsDocumentReady = False
             Application.DoEvents()
-            strText = ScanWindows(Me.Handle)
+            strText = GetStatus(Me.Handle)
         Loop
 
-        WindowScanning.ScanState.Completed = False
-        lngR = SendPageNo(Me.Handle, intPage)
+        modGlobals.IsDocumentReady = False
+        lngR = SetStartPage(Me.Handle, intPage)
     End Sub
 
     Public Sub DisableToolbar()
@@ -709,13 +709,13 @@ Partial Public Class PDFView
 
         Dim lngR As Integer
         Dim strText As String
-        WindowScanning.ScanState.Completed = False
-        Do While WindowScanning.ScanState.Completed = False
+        modGlobals.IsDocumentReady = False
+        Do While modGlobals.IsDocumentReady = False
 
             Application.DoEvents()
-            strText = ScanWindows(Me.Handle)
+            strText = GetStatus(Me.Handle)
         Loop
-        WindowScanning.ScanState.Completed = False
+        modGlobals.IsDocumentReady = False
 
         If m_IsNewVersion Then
             ' Notifications are turned off while the toolbars are disabled one by one, then turned
@@ -735,7 +735,7 @@ Partial Public Class PDFView
             Exit Sub
         Else
             ' Older readers take a single toolbar state message, where 0 disables the toolbar.
-            lngR = SendToolbarState(Me.Handle, 0)
+            lngR = SetWindowEnabled(Me.Handle, 0)
             m_InitialToolbarDisabled = True
         End If
 

@@ -55,9 +55,9 @@ Partial Public Class PDFView
         ' Reading Handle makes Windows Forms create the control's window handle if it does not
         ' exist yet. The second argument is 0 for Disable and 1 for Enable, and the string
         ' argument differs for each toolbar.
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3220))
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3220))
         ' This stores the requested state, not a confirmed one, because retval is never checked.
-        TRA6UAnuWP = True
+        m_FileReserve2 = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -69,8 +69,8 @@ Partial Public Class PDFView
             Call WaitforResponse()
         End If
         ' Pairs with DisableFileToolbar and clears the same flag.
-        retval = vva6yd9MBu(Handle, 1, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3232))
-        TRA6UAnuWP = False
+        retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3232))
+        m_FileReserve2 = False
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -83,8 +83,8 @@ Partial Public Class PDFView
         End If
         ' Close calls take no state argument. In this region no Open method resets a Close flag
         ' once it is True.
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3244))
-        tAb6D48TYZ = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3244))
+        m_FileReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -95,8 +95,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3256))
-        KqaqfRR5le = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3256))
+        m_FindReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -107,8 +107,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3268))
-        wQN63EolSC = True
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3268))
+        m_MenuReserve2 = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -119,8 +119,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 1, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3280))
-        wQN63EolSC = False
+        retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3280))
+        m_MenuReserve2 = False
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -133,7 +133,7 @@ Partial Public Class PDFView
         End If
         ' The Close result is ignored here too, so the width nudge and the flag run whether or not
         ' the menu closed.
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3292))
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3292))
         ' Changing the parent form's width by one pixel and then back forces a resize, and so a
         ' re-layout of the form after the menu closes. For example, a width of 800 becomes 801 and
         ' then 800, leaving the final size unchanged.
@@ -143,7 +143,7 @@ Partial Public Class PDFView
         wid = Me.FindForm.Width
         Me.FindForm.Width = wid + 1
         Me.FindForm.Width = wid
-        ISU6hPX0xr = True
+        m_MenuReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -154,8 +154,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3304))
-        oXhq9KCjZb = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3304))
+        m_PagesLayoutReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -166,8 +166,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3332))
-        GWxqqF3pdN = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3332))
+        m_PagesNavigatReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -181,8 +181,8 @@ Partial Public Class PDFView
         ' The disable call passes 0 and the enable call passes 1. The same flag pairs
         ' DisablePropertiesToolbar with EnablePropertiesToolbar, and ClosePropertiesToolbar uses a
         ' different one.
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3368))
-        VEA6c4Gcjh = True
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3368))
+        m_PropertReserv2 = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -193,8 +193,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 1, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3392))
-        VEA6c4Gcjh = False
+        retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3392))
+        m_PropertReserv2 = False
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -205,8 +205,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3416))
-        tJl6piPEql = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3416))
+        m_PropertReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -217,8 +217,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3440))
-        SyiqKJ2n2i = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3440))
+        m_RotateReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -229,8 +229,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3466))
-        vvOqIN9y2g = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3466))
+        m_StandardReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -241,8 +241,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3486))
-        HIBqiJRQcx = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3486))
+        m_ZoomReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -255,8 +255,8 @@ Partial Public Class PDFView
         End If
         ' The string argument differs from the Enable and Close calls for this toolbar, so the
         ' three methods are not interchangeable.
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3498))
-        t4K6lTwA8i = True
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3498))
+        m_CommentAndM2 = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -267,8 +267,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 1, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3538))
-        t4K6lTwA8i = False
+        retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3538))
+        m_CommentAndM2 = False
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -279,8 +279,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3578))
-        NBd6gc3n1a = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3578))
+        m_CommentAndM = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -291,8 +291,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = AUU6KELZO6(Handle, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3618))
-        htLqLnduJd = True
+        retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3618))
+        m_DocumentOptiReserve = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -305,8 +305,8 @@ Partial Public Class PDFView
         End If
         ' Among the methods shown, only this one sets its flag, and no Enable counterpart exists
         ' in this region to clear it.
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3654))
-        g6j6khiJt7 = True
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3654))
+        _is_launch_document_toolbar_disabled = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -319,8 +319,8 @@ Partial Public Class PDFView
         End If
         ' The Disable and Enable flag for this toolbar is kept apart from the flag written by
         ' ClosePagesLayoutToolbar.
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3688))
-        qCh6zlbY5L = True
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3688))
+        m_PagesLayoutReserve2 = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -331,8 +331,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 1, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3716))
-        qCh6zlbY5L = False
+        retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3716))
+        m_PagesLayoutReserve2 = False
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -343,8 +343,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3744))
-        XBWq6Fs58o = True
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3744))
+        m_PagesNavigatReserve2 = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -355,8 +355,8 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 1, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3780))
-        XBWq6Fs58o = False
+        retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3780))
+        m_PagesNavigatReserve2 = False
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -368,8 +368,8 @@ Partial Public Class PDFView
             Call WaitforResponse()
         End If
         ' The Disable flag here is separate from the flag set by CloseDocumentOptionsToolbar.
-        retval = vva6yd9MBu(Handle, 0, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3816))
-        LjGqShnbMP = True
+        retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3816))
+        m_DocumentOptiReserve2 = True
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
@@ -380,8 +380,23 @@ Partial Public Class PDFView
         If isNetVer() = True Then
             Call WaitforResponse()
         End If
-        retval = vva6yd9MBu(Handle, 1, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(3852))
-        LjGqShnbMP = False
+        retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3852))
+        m_DocumentOptiReserve2 = False
+    End Sub
+
+
+    ''' <summary>
+    ''' Waits, pumping messages, until GetStatus finds the reader ready: the loop that the
+    ''' PDFView.4 methods hold inline.
+    ''' </summary>
+    Private Sub WaitforResponse()
+        Dim strStatus As String
+        modGlobals.IsDocumentReady = False
+        Do Until modGlobals.IsDocumentReady
+            System.Windows.Forms.Application.DoEvents()
+            strStatus = GetStatus(Me.Handle)
+        Loop
+        modGlobals.IsDocumentReady = False
     End Sub
 
 #End Region

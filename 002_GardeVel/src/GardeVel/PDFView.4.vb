@@ -36,7 +36,20 @@ Partial Public Class PDFView
     ''' When True, each individual toolbar method waits for IsDocumentReady before acting.
     ''' EnableToolbar and CloseToolbar clear it while they run their batch of calls.
     ''' </summary>
-    Dim _is_document_processing As Boolean
+    Private Property isNetVer As Boolean
+
+    ''' <summary>
+    ''' The toolbar names that the Enable, Disable and Close methods below pass to the walkers.
+    ''' </summary>
+    Private NotInheritable Class _cTool
+        Public Const CTOOL_LAUNCHWORD As String = "Launch Document"
+        Public Const CTOOL_LINKS As String = "Links"
+        Public Const CTOOL_MEASURING As String = "Measuring"
+        Public Const CTOOL_FIND As String = "Find"
+        Public Const CTOOL_ZOOM As String = "Zoom"
+        Public Const CTOOL_STANDARD As String = "Standard"
+        Public Const CTOOL_ROTATEVIEW As String = "Rotate View"
+    End Class
 
 #End Region
 
@@ -53,7 +66,7 @@ Partial Public Class PDFView
         ' over from an earlier signal cannot end the wait. DoEvents keeps the message loop running
         ' so IsDocumentReady can be set, and the method does not return until it is. The flag is
         ' cleared again afterwards so the next wait also starts from False.
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -75,7 +88,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -96,7 +109,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -116,7 +129,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -135,7 +148,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -155,7 +168,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -174,7 +187,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -194,7 +207,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -212,7 +225,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -232,7 +245,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -250,7 +263,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -270,7 +283,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -288,7 +301,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -312,7 +325,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -322,7 +335,7 @@ Partial Public Class PDFView
             modGlobals.IsDocumentReady = False
         End If
 
-        Dim lngResult As Integer = CInt(VBCloseToolbar(Me.Handle, _cTool.CTOOL_LAUNCHWORD))
+        Dim lngResult As Integer = CInt(CloseWindowByCaption(Me.Handle, _cTool.CTOOL_LAUNCHWORD))
         _is_launch_document_toolbar_closed = True
     End Sub
 #End Region
@@ -332,7 +345,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -342,7 +355,7 @@ Partial Public Class PDFView
             modGlobals.IsDocumentReady = False
         End If
 
-        Dim lngResult As Integer = CInt(VBCloseToolbar(Me.Handle, _cTool.CTOOL_LINKS))
+        Dim lngResult As Integer = CInt(CloseWindowByCaption(Me.Handle, _cTool.CTOOL_LINKS))
         _is_links_toolbar_closed = True
     End Sub
 #End Region
@@ -352,7 +365,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If _is_document_processing Then
+        If isNetVer Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -362,7 +375,7 @@ Partial Public Class PDFView
             modGlobals.IsDocumentReady = False
         End If
 
-        Dim lngResult As Integer = CInt(VBCloseToolbar(Me.Handle, _cTool.CTOOL_MEASURING))
+        Dim lngResult As Integer = CInt(CloseWindowByCaption(Me.Handle, _cTool.CTOOL_MEASURING))
         _is_measuring_toolbar_closed = True
     End Sub
 #End Region
@@ -387,7 +400,7 @@ Partial Public Class PDFView
 
 
         ' 0 disables the page view; EnablePageView passes 1.
-        Dim lngResult As Integer = CInt(VBDisablePageView(Me.Handle, 0))
+        Dim lngResult As Integer = CInt(EnableStatusWindows(Me.Handle, 0))
         _is_page_view_disabled = True
     End Sub
 
@@ -401,7 +414,7 @@ Partial Public Class PDFView
         Loop
         modGlobals.IsDocumentReady = False
 
-        Dim lngResult As Integer = CInt(VBDisablePageView(Me.Handle, 1))
+        Dim lngResult As Integer = CInt(EnableStatusWindows(Me.Handle, 1))
         _is_page_view_disabled = False
     End Sub
 #End Region
@@ -424,11 +437,11 @@ Partial Public Class PDFView
         modGlobals.IsDocumentReady = False
 
         ' 0 disables the tabs, and the bookmark flag is passed through unchanged.
-        Dim lngResult As Integer = CInt(VBDisableTabs(Me.Handle, 0, blnDisableBookmarks))
-        _is_tabs_disabled = True
+        Dim lngResult As Integer = CInt(EnablePageWindows(Me.Handle, 0, blnDisableBookmarks))
+        m_InitialTabDisabled = True
         ' Holds the bookmark choice of the most recent tabs call, whether Disable, Enable or Close
         ' made it.
-        _tabs_bookmarks_disabled = blnDisableBookmarks
+        m_TabClass = blnDisableBookmarks
     End Sub
 
     Public Sub EnableTabs()
@@ -445,9 +458,9 @@ Partial Public Class PDFView
         modGlobals.IsDocumentReady = False
 
         ' 1 enables the tabs, while the bookmark argument is still passed through as given.
-        Dim lngResult As Integer = CInt(VBDisableTabs(Me.Handle, 1, blnDisableBookmarks))
-        _is_tabs_disabled = False
-        _tabs_bookmarks_disabled = blnDisableBookmarks
+        Dim lngResult As Integer = CInt(EnablePageWindows(Me.Handle, 1, blnDisableBookmarks))
+        m_InitialTabDisabled = False
+        m_TabClass = blnDisableBookmarks
     End Sub
 
     Public Sub CloseTabs()
@@ -463,9 +476,9 @@ Partial Public Class PDFView
         Loop
         modGlobals.IsDocumentReady = False
 
-        Dim lngResult As Integer = CInt(VBCloseTabs(Me.Handle, blnDisableBookmarks))
-        _is_tabs_closed = True
-        _tabs_bookmarks_disabled = blnDisableBookmarks
+        Dim lngResult As Integer = CInt(HideToolbarWindows(Me.Handle, blnDisableBookmarks))
+        m_InitialTabClosed = True
+        m_TabClass = blnDisableBookmarks
     End Sub
 #End Region
 
@@ -484,10 +497,10 @@ Partial Public Class PDFView
         Loop
         modGlobals.IsDocumentReady = False
 
-        If _use_individual_toolbars Then
+        If m_IsNewVersion Then
             ' Cleared so each Enable call below skips its own wait, because the wait above has
             ' already run.
-            _is_document_processing = False
+            isNetVer = False
             EnableCommentAndMarkupToolbar()
             EnableFileToolbar()
             EnableFindToolbar()
@@ -497,12 +510,12 @@ Partial Public Class PDFView
             EnableRotateViewToolbar()
             EnableStandardToolbar()
             EnableZoomToolbar()
-            _is_toolbar_disabled = False
+            m_InitialToolbarDisabled = False
             ' Set to True here whatever it held before the call.
-            _is_document_processing = True
+            isNetVer = True
         Else
-            Dim lngResult As Integer = CInt(VBShowToolbar(Me.Handle, 1))
-            _is_toolbar_disabled = False
+            Dim lngResult As Integer = CInt(SetWindowEnabled(Me.Handle, 1))
+            m_InitialToolbarDisabled = False
         End If
     End Sub
 
@@ -520,9 +533,9 @@ Partial Public Class PDFView
             If Len(strStatus) Then Exit Do
         Loop
 
-        If _use_individual_toolbars Then
+        If m_IsNewVersion Then
             ' Cleared so each Close call below skips its own wait.
-            _is_document_processing = False
+            isNetVer = False
             CloseCommentAndMarkupToolbar()
             CloseFileToolbar()
             CloseFindToolbar()
@@ -535,22 +548,22 @@ Partial Public Class PDFView
 
             ' Widening the viewer by one pixel and restoring it resizes it twice, so it lays out
             ' again without the closed toolbars. The final width is unchanged.
-            Dim x As Integer = axpdfviwr.Width
-            axpdfviwr.Width = x + 1
-            axpdfviwr.Width = x
-            _is_toolbar_closed = True
-            _is_document_processing = True
+            Dim x As Integer = WebBrowser1.Width
+            WebBrowser1.Width = x + 1
+            WebBrowser1.Width = x
+            m_InitialToolbarClosed = True
+            isNetVer = True
         Else
-            Dim lngResult As Integer = CInt(VBCloseAllToolbars(Me.Handle))
+            Dim lngResult As Integer = CInt(ArrangeViewerWindows(Me.Handle))
             ' When maximized, the same resize step is applied to the height instead.
             If _is_maximized Then
-                Dim y As Integer = axpdfviwr.Height
-                axpdfviwr.Height = y + 1
-                axpdfviwr.Height = y
+                Dim y As Integer = WebBrowser1.Height
+                WebBrowser1.Height = y + 1
+                WebBrowser1.Height = y
             ElseIf _current_view_mode < 8 AndAlso _is_viewer_present Then
                 VScrollBar1.Visible = True
             End If
-            _is_toolbar_closed = True
+            m_InitialToolbarClosed = True
         End If
 
     End Sub
@@ -569,13 +582,13 @@ Partial Public Class PDFView
         Dim result As Boolean
         Dim strLocalFile As String
 
-        ' The source is picked in this order: an explicit path; else CurrentFilePath when it is
-        ' non-empty and exists on disk; else _file_name_path_unlocked.
+        ' The source is picked in this order: an explicit path; else m_Path when it is
+        ' non-empty and exists on disk; else m_TempOpenFile.
         If Trim(strSourcePDF) = "" Then
-            If Len(CurrentFilePath) AndAlso File.Exists(CurrentFilePath) Then
-                strLocalFile = LCase(CurrentFilePath)
+            If Len(m_Path) AndAlso File.Exists(m_Path) Then
+                strLocalFile = LCase(m_Path)
             Else
-                strLocalFile = LCase(_file_name_path_unlocked)
+                strLocalFile = LCase(m_TempOpenFile)
             End If
         Else
             strLocalFile = LCase(Trim(strSourcePDF))

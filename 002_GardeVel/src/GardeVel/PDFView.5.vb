@@ -19,13 +19,13 @@ Namespace GardeVel
             strFindWindow = vbNullString
             ' The three class names are tried in order and the first non-zero handle wins. Later
             ' names are searched only when earlier ones find nothing.
-            fhWnd = TSkkfjJT9(strFindWindow, ".A&crobat")
+            fhWnd = FindWindow(strFindWindow, ".A&crobat")
             If fhWnd.ToInt32 = 0 Then
                 strFindWindow = vbNullString
-                fhWnd = TSkkfjJT9(strFindWindow, ".B&rowseUIWndClass")
+                fhWnd = FindWindow(strFindWindow, ".B&rowseUIWndClass")
                 If fhWnd.ToInt32 = 0 Then
                     strFindWindow = vbNullString
-                    fhWnd = TSkkfjJT9(strFindWindow, "Acrobat:mainFrame")
+                    fhWnd = FindWindow(strFindWindow, "Acrobat:mainFrame")
                 End If
             End If
             If fhWnd.ToInt32 = 0 Then
@@ -34,8 +34,8 @@ Namespace GardeVel
             End If
             ' The result comes only from the second call; the first call's return value is
             ' overwritten.
-            ReturnValue = SiYXnRTST(fhWnd, 16, 0, CStr(0))
-            ReturnValue = SiYXnRTST(fhWnd, 2, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, 16, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, 2, 0, CStr(0))
             ' A zero return is reported as success.
             If ReturnValue = 0 Then
                 CloseAcrobat = True
@@ -50,28 +50,28 @@ Namespace GardeVel
             Dim ReturnValue As Integer
             Dim rockstars() As System.Diagnostics.Process
             Dim rockstar As System.Diagnostics.Process
-            ' znWqnVivB9 picks the window name to search for; 6, 7 and 8 use the same one.
-            Select Case znWqnVivB9
+            ' iReaderVersion picks the window name to search for; 6, 7 and 8 use the same one.
+            Select Case iReaderVersion
                 Case 4
-                    fhWnd = TSkkfjJT9("ACROBAT READ", vbNullString)
+                    fhWnd = FindWindow("ACROBAT READ", vbNullString)
                 Case 5
-                    fhWnd = TSkkfjJT9("Reader:mainFrame", vbNullString)
+                    fhWnd = FindWindow("Reader:mainFrame", vbNullString)
                 Case 6, 7
-                    fhWnd = TSkkfjJT9("AcrobatSDIWindow", vbNullString)
+                    fhWnd = FindWindow("AcrobatSDIWindow", vbNullString)
                 Case 8
-                    fhWnd = TSkkfjJT9("AcrobatSDIWindow", vbNullString)
+                    fhWnd = FindWindow("AcrobatSDIWindow", vbNullString)
                 Case Else
-                    fhWnd = TSkkfjJT9("ACROREAD/AcrobatSDIWindow", vbNullString)
+                    fhWnd = FindWindow("ACROREAD/AcrobatSDIWindow", vbNullString)
             End Select
             If fhWnd.ToInt32 = 0 Then
                 CloseReader = False
                 Exit Function
             End If
-            ReturnValue = SiYXnRTST(fhWnd, 16, 0, CStr(0))
-            ReturnValue = SiYXnRTST(fhWnd, 2, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, 16, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, 2, 0, CStr(0))
             ' Above 7, every process with this name is killed, not just the one owning the window
             ' found. This is reached only when a window was found.
-            If znWqnVivB9 > 7 Then
+            If iReaderVersion > 7 Then
                 rockstars = System.Diagnostics.Process.GetProcessesByName("ACRORd32")
                 ' If Kill throws, for example because the process has already exited, On Error
                 ' Resume Next moves on to the next process.
@@ -122,10 +122,10 @@ Namespace GardeVel
             szClsName = Space(255)
             ' The result is trimmed to the returned length so the padding spaces are not compared
             ' against class names.
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
-            SetStartPage = osX6mbhY70(hwnd)
+            SetStartPage = MyGetWindowText(hwnd)
             ' An AVL_AVView subtree is never searched. Neither is a Static window reading
             ' "Document modified".
             If szClsName = "AVL_AVView" Then Exit Function
@@ -135,9 +135,9 @@ Namespace GardeVel
 
             ' For 9 the caption checks are skipped, so AVL_AVPageView always goes on to the test
             ' below.
-            If znWqnVivB9 <> 9 Then
+            If iReaderVersion <> 9 Then
                 If szClsName = "AVL_AVPageView" Then
-                    Select Case znWqnVivB9
+                    Select Case iReaderVersion
                         Case 8, 10, 11 'AR9
                             If SetStartPage = "Adobe PDF Document" Then Exit Function
                         Case 6, 7 'AR7/8
@@ -150,12 +150,12 @@ Namespace GardeVel
                 End If
             End If
 
-            Dim recRectangle As UF0yMy2mMZfuKhfJaC
+            Dim recRectangle As RECT
             Dim i As Integer
             Dim strStartPage As String
             If szClsName = "AVL_AVPageView" Then
-                Vr1paFXso(hwnd, recRectangle)
-                i = recRectangle.nD4qhp80lW - recRectangle.Ir6qD5TTky
+                GetWindowRect(hwnd, recRectangle)
+                i = recRectangle.RIGHT - recRectangle.LEFT
 
                 ' Only a window whose two rectangle fields differ by exactly 60 takes the start
                 ' page; any other AVL_AVPageView falls through to its children.
@@ -163,75 +163,75 @@ Namespace GardeVel
                     strStartPage = CStr(StartPage)
                     ' The same three-call sequence is used in every branch that sets the page, and
                     ' each branch exits right after it, so at most one window per call is changed.
-                    SiYXnRTST(hwnd, 12, 0, strStartPage)
-                    COS6qTIWnL(hwnd, 256, 13, 0)
-                    i = YXM6MPN1Xh(hwnd, -1)
+                    SendMessage(hwnd, 12, 0, strStartPage)
+                    PostMessage(hwnd, 256, 13, 0)
+                    i = WaitForSingleObject(hwnd, -1)
                     Exit Function
                 End If
             ElseIf szClsName = "msctls_trackbar32" Then
                 If InStr(SetStartPage, "Document") <> 0 Then
                     strStartPage = CStr(StartPage)
-                    SiYXnRTST(hwnd, 12, 0, strStartPage)
-                    COS6qTIWnL(hwnd, 256, 13, 0)
-                    i = YXM6MPN1Xh(hwnd, -1)
+                    SendMessage(hwnd, 12, 0, strStartPage)
+                    PostMessage(hwnd, 256, 13, 0)
+                    i = WaitForSingleObject(hwnd, -1)
                     Exit Function
                 End If
             ElseIf szClsName = "msctls_statusbar32" OrElse szClsName = "AVL_AVRenderView" Then
-                If znWqnVivB9 = 8 Then
-                    Vr1paFXso(hwnd, recRectangle)
-                    i = recRectangle.nD4qhp80lW - recRectangle.Ir6qD5TTky
+                If iReaderVersion = 8 Then
+                    GetWindowRect(hwnd, recRectangle)
+                    i = recRectangle.RIGHT - recRectangle.LEFT
                     ' For 8 the accepted difference is 26 to 40 inclusive.
                     If i >= 26 AndAlso i <= 40 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, 12, 0, strStartPage)
+                        PostMessage(hwnd, 256, 13, 0)
+                        i = WaitForSingleObject(hwnd, -1)
                         Exit Function
                     End If
-                ElseIf znWqnVivB9 = 9 Then
+                ElseIf iReaderVersion = 9 Then
                     ' j is a field, so the count carries across recursive calls and across
                     ' separate walks. Only the fifth match acts, and j is reset only when that
                     ' happens.
                     j += 1
                     If j = 5 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, 12, 0, strStartPage)
+                        PostMessage(hwnd, 256, 13, 0)
+                        i = WaitForSingleObject(hwnd, -1)
                         j = 0
                         Exit Function
                     End If
-                ElseIf znWqnVivB9 > 9 Then
+                ElseIf iReaderVersion > 9 Then
                     ' Here the second matching window acts. This shares the j count with the case
                     ' above.
                     j += 1
                     If j = 2 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, 12, 0, strStartPage)
+                        PostMessage(hwnd, 256, 13, 0)
+                        i = WaitForSingleObject(hwnd, -1)
                         j = 0
                         Exit Function
                     End If
                 Else
                     If InStr(1, SetStartPage, "PAGE_CAPTION", vbBinaryCompare) <> 0 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, 12, 0, strStartPage)
+                        PostMessage(hwnd, 256, 13, 0)
+                        i = WaitForSingleObject(hwnd, -1)
                         Exit Function
                     End If
                 End If
             End If
             childCount = 0
-            hwndChild = fN969p5AKi(hwnd, 5)
+            hwndChild = GetWindow(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ' Children are stored from index 1, and index 0 is never used. The loop below runs
                 ' 1 To childCount, so it walks the siblings in the order they were found.
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = fN969p5AKi(hwndChild, 2)
+                hwndChild = GetWindow(hwndChild, 2)
             Loop
             Dim strPageCaption As String
             ' Below 8, the walk stops at the first child that returns a non-blank string. From 8
@@ -241,7 +241,7 @@ Namespace GardeVel
                 strPageCaption = SetStartPage(aryhwnds(i), StartPage)
                 strPageCaption = Trim(strPageCaption)
                 If Len(strPageCaption) Then
-                    If znWqnVivB9 < 8 Then
+                    If iReaderVersion < 8 Then
                         Exit For
                     Else
                         If YysqsCl9B6 = True Then
@@ -264,10 +264,10 @@ Namespace GardeVel
             Dim hwndChild As IntPtr
 
             szClsName = Space(255)
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
-            SetStartPageAtDot = osX6mbhY70(hwnd)
+            SetStartPageAtDot = MyGetWindowText(hwnd)
             If szClsName = "AVL_AVView" Then Exit Function
             If szClsName = "Static" Then
                 If SetStartPageAtDot = "Document modified" Then Exit Function
@@ -275,9 +275,9 @@ Namespace GardeVel
 
             ' Unlike SetStartPage, 10 and 11 are tested here but match no case, so they behave
             ' like 9.
-            If znWqnVivB9 < 9 Then
+            If iReaderVersion < 9 Then
                 If szClsName = "AVL_AVPageView" Then
-                    Select Case znWqnVivB9
+                    Select Case iReaderVersion
                         Case 8 'AR9
                             If SetStartPageAtDot = "Adobe PDF Document" Then Exit Function
                         Case 6, 7 'AR7/8
@@ -297,25 +297,25 @@ Namespace GardeVel
                 ' "Page 3 of 10".
                 If Strings.Right(SetStartPageAtDot, 1) = "." Then  'a problem in Acrobat 7 (heading with a "dot", 20080508)
                     Dim strStartPage As String = CStr(StartPage)
-                    SiYXnRTST(hwnd, 12, 0, strStartPage)
-                    COS6qTIWnL(hwnd, 256, 13, 0)
-                    i = YXM6MPN1Xh(hwnd, -1)
+                    SendMessage(hwnd, 12, 0, strStartPage)
+                    PostMessage(hwnd, 256, 13, 0)
+                    i = WaitForSingleObject(hwnd, -1)
                     Exit Function
                 End If
             End If
 
             childCount = 0
-            hwndChild = fN969p5AKi(hwnd, 5)
+            hwndChild = GetWindow(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = fN969p5AKi(hwndChild, 2)
+                hwndChild = GetWindow(hwndChild, 2)
             Loop
             For i = 1 To childCount
                 strPageCaption = SetStartPageAtDot(aryhwnds(i), StartPage)
                 strPageCaption = Trim(strPageCaption)
-                ' This stops at the first child returning non-blank text, whatever znWqnVivB9 is.
+                ' This stops at the first child returning non-blank text, whatever iReaderVersion is.
                 If Len(strPageCaption) Then Exit For
             Next
             SetStartPageAtDot = strPageCaption
@@ -330,10 +330,10 @@ Namespace GardeVel
             Dim aryhwnds() As IntPtr
 
             szClsName = Space(255)
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
-            EnableStatusWindows = osX6mbhY70(hwnd)
+            EnableStatusWindows = MyGetWindowText(hwnd)
 
             ' Reaching the page view resets the shared counter and ends this branch without
             ' descending.
@@ -344,8 +344,8 @@ Namespace GardeVel
 
             If szClsName = "Static" Then Exit Function
 
-            If znWqnVivB9 < 9 AndAlso szClsName = "AVL_AVView" Then
-                Select Case znWqnVivB9
+            If iReaderVersion < 9 AndAlso szClsName = "AVL_AVView" Then
+                Select Case iReaderVersion
                     Case 4, 5
                         If EnableStatusWindows = "PDFDOC" Then Exit Function
                     Case 8
@@ -369,25 +369,25 @@ Namespace GardeVel
                 ' e.g. the second trackbar after a reset.
                 k += 1
                 If k <> 2 Then
-                    i = YnH6SF46SB(hwnd, StartPage)
+                    i = EnableWindow(hwnd, StartPage)
                 End If
             ElseIf szClsName = "msctls_statusbar32" Then
-                i = YnH6SF46SB(hwnd, StartPage)
+                i = EnableWindow(hwnd, StartPage)
             ElseIf szClsName = "AVL_AVRenderView" Then 'for adobe acrobat 5.0
                 ' Only these three exact strings act; any other text, even with different spacing,
                 ' falls through.
                 If EnableStatusWindows = "There is no previous page" Or EnableStatusWindows = "Next page: (1 of 2)" Or EnableStatusWindows = "Next View" Then
-                    i = YnH6SF46SB(hwnd, StartPage)
+                    i = EnableWindow(hwnd, StartPage)
                 End If
             End If
 
             childCount = 0
-            hwndChild = fN969p5AKi(hwnd, 5)
+            hwndChild = GetWindow(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = fN969p5AKi(hwndChild, 2)
+                hwndChild = GetWindow(hwndChild, 2)
             Loop
             Dim strPageCaption As String
             For i = 1 To childCount
@@ -407,35 +407,35 @@ Namespace GardeVel
             Dim aryhwnds() As IntPtr
 
             szClsName = Space(255)
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
-            EnablePageWindows = osX6mbhY70(hwnd)
+            EnablePageWindows = MyGetWindowText(hwnd)
             Dim i As Integer
             ' Trackbars are acted on before any early exit, so they are handled even when their
             ' text would otherwise stop the walk.
             If szClsName = "msctls_trackbar32" Then
-                i = YnH6SF46SB(hwnd, StartPage)
-            ElseIf znWqnVivB9 < 8 Then
+                i = EnableWindow(hwnd, StartPage)
+            ElseIf iReaderVersion < 8 Then
                 If szClsName = "msctls_statusbar32" And EnablePageWindows = "Page Freeze" Then
-                    i = YnH6SF46SB(hwnd, StartPage)
+                    i = EnableWindow(hwnd, StartPage)
                 End If
                 If szClsName = "AVL_AVRenderView" And EnablePageWindows = "PAGE_CAPTION" Then
                     ' The mapping is inverted: True passes 0, False passes 1.
                     If enableNextPage Then
-                        i = YnH6SF46SB(hwnd, 0)
+                        i = EnableWindow(hwnd, 0)
                     Else
-                        i = YnH6SF46SB(hwnd, 1)
+                        i = EnableWindow(hwnd, 1)
                     End If
                 End If
             Else
                 If szClsName = "msctls_statusbar32" And EnablePageWindows = "Page Freeze" Then
-                    i = YnH6SF46SB(hwnd, StartPage)
+                    i = EnableWindow(hwnd, StartPage)
                 End If
                 If szClsName = "AVL_AVRenderView" And EnablePageWindows = "PAGE_CAPTION" Then
                     If enableNextPage Then
-                        i = YnH6SF46SB(hwnd, 0)
+                        i = EnableWindow(hwnd, 0)
                     Else
-                        i = YnH6SF46SB(hwnd, 1)
+                        i = EnableWindow(hwnd, 1)
                     End If
                 End If
             End If
@@ -449,7 +449,7 @@ Namespace GardeVel
             End If
 
             If szClsName = "AVL_AVPageView" Then
-                Select Case znWqnVivB9
+                Select Case iReaderVersion
                     Case 4, 5 'AR4/5
                         If EnablePageWindows = "PDFDOC" Then Exit Function
                     ' This covers every value above 7, including 10 and 11.
@@ -461,12 +461,12 @@ Namespace GardeVel
             End If
 
             childCount = 0
-            hwndChild = fN969p5AKi(hwnd, 5)
+            hwndChild = GetWindow(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = fN969p5AKi(hwndChild, 2)
+                hwndChild = GetWindow(hwndChild, 2)
             Loop
             Dim strPageCaption As String
             For i = 1 To childCount

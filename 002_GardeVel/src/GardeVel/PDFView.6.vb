@@ -26,49 +26,49 @@ Namespace GardeVel
       length = 256
       className = Space(255)
       ' The returned length trims the padded buffer. A zero length leaves className empty.
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       ' The window's own text goes into the return value first because the tests below compare
       ' against it. It is returned only on an early exit. Otherwise the first non-blank child
       ' result replaces it. A non-blank return makes each caller up the chain stop its child loop,
       ' so an early exit on a window with text ends the whole walk.
-      HideToolbarWindows = osX6mbhY70(hWnd)
+      HideToolbarWindows = MyGetWindowText(hWnd)
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6074) Then
+      If className = StringData.StringTable.GetString(6074) Then
         ' Values 4 and 5, values above 7, and all other values each stop descending on a different
         ' text.
-        If znWqnVivB9 = 4 OrElse znWqnVivB9 = 5 Then
-          If HideToolbarWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6098) Then Exit Function
-        ElseIf znWqnVivB9 > 7 Then
-          If HideToolbarWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6120) Then Exit Function
+        If iReaderVersion = 4 OrElse iReaderVersion = 5 Then
+          If HideToolbarWindows = StringData.StringTable.GetString(6098) Then Exit Function
+        ElseIf iReaderVersion > 7 Then
+          If HideToolbarWindows = StringData.StringTable.GetString(6120) Then Exit Function
         Else
-          If HideToolbarWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6150) Then Exit Function
+          If HideToolbarWindows = StringData.StringTable.GetString(6150) Then Exit Function
         End If
       End If
 
       ' Values below 8 use the first pair of class and text tests, and 8 or above use the second.
-      If znWqnVivB9 < 8 Then
-        If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6174) And HideToolbarWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6198) Then
-          COS6qTIWnL(hWnd, 16, 0, 0)
+      If iReaderVersion < 8 Then
+        If className = StringData.StringTable.GetString(6174) And HideToolbarWindows = StringData.StringTable.GetString(6198) Then
+          PostMessage(hWnd, 16, 0, 0)
         End If
-        If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6220) And HideToolbarWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6244) Then
+        If className = StringData.StringTable.GetString(6220) And HideToolbarWindows = StringData.StringTable.GetString(6244) Then
           ' When disable is True, 0 is passed; when it is False, 1 is passed.
           If disable Then
-            i = YnH6SF46SB(hWnd, 0)
+            i = EnableWindow(hWnd, 0)
           Else
-            i = YnH6SF46SB(hWnd, 1)
+            i = EnableWindow(hWnd, 1)
           End If
         End If
       Else
-        If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6276) And HideToolbarWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6300) Then
-          COS6qTIWnL(hWnd, 16, 0, 0)
+        If className = StringData.StringTable.GetString(6276) And HideToolbarWindows = StringData.StringTable.GetString(6300) Then
+          PostMessage(hWnd, 16, 0, 0)
         End If
-        If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6332) And HideToolbarWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6356) Then
+        If className = StringData.StringTable.GetString(6332) And HideToolbarWindows = StringData.StringTable.GetString(6356) Then
           If disable Then
-            i = YnH6SF46SB(hWnd, 0)
+            i = EnableWindow(hWnd, 0)
           Else
-            i = YnH6SF46SB(hWnd, 1)
+            i = EnableWindow(hWnd, 1)
           End If
         End If
       End If
@@ -77,12 +77,12 @@ Namespace GardeVel
       ' children, the array stays Nothing, the loop below does not run, and an empty string is
       ' returned.
       count = 0
-      child = fN969p5AKi(hWnd, 5)
+      child = GetWindow(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = fN969p5AKi(child, 2)
+        child = GetWindow(child, 2)
       End While
 
       For i = 1 To count
@@ -108,26 +108,26 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
-      SetWindowEnabled = osX6mbhY70(hWnd)
+      SetWindowEnabled = MyGetWindowText(hWnd)
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6388) AndAlso SetWindowEnabled = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6412) Then
-        i = YnH6SF46SB(hWnd, enabled)
+      If className = StringData.StringTable.GetString(6388) AndAlso SetWindowEnabled = StringData.StringTable.GetString(6412) Then
+        i = EnableWindow(hWnd, enabled)
         Exit Function
       End If
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6446) Then
-        If SetWindowEnabled = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6470) Then
-          i = YnH6SF46SB(hWnd, enabled)
+      If className = StringData.StringTable.GetString(6446) Then
+        If SetWindowEnabled = StringData.StringTable.GetString(6470) Then
+          i = EnableWindow(hWnd, enabled)
         End If
-        ' When znWqnVivB9 is above 8, neither stop applies, so the walk continues into this
+        ' When iReaderVersion is above 8, neither stop applies, so the walk continues into this
         ' window's children.
-        If SetWindowEnabled = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6494) AndAlso znWqnVivB9 < 8 Then
+        If SetWindowEnabled = StringData.StringTable.GetString(6494) AndAlso iReaderVersion < 8 Then
           Exit Function
         End If
-        If SetWindowEnabled = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6518) AndAlso znWqnVivB9 = 8 Then
+        If SetWindowEnabled = StringData.StringTable.GetString(6518) AndAlso iReaderVersion = 8 Then
           Exit Function
         End If
       End If
@@ -136,12 +136,12 @@ Namespace GardeVel
       ' childCaption is never assigned.
       Dim count As Short = 0
 
-      child = fN969p5AKi(hWnd, 5)
+      child = GetWindow(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = fN969p5AKi(child, 2)
+        child = GetWindow(child, 2)
       End While
 
       For i = 1 To count
@@ -155,7 +155,7 @@ Namespace GardeVel
       SetWindowEnabled = childCaption
     End Function
 
-    Private Function SetWindowEnabledByCaption(ByRef hWnd As IntPtr, ByRef enabled As Short, ByRef caption As String) As String
+    Private Function VBEnableToolbar(ByRef hWnd As IntPtr, ByRef enabled As Short, ByRef caption As String) As String
       Dim className As String
       Dim length As Integer
       Dim child As IntPtr
@@ -167,38 +167,38 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
-      SetWindowEnabledByCaption = osX6mbhY70(hWnd)
+      VBEnableToolbar = MyGetWindowText(hWnd)
 
       ' A window of this class stops the walk into its subtree before any caption test.
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6548) Then
+      If className = StringData.StringTable.GetString(6548) Then
         Exit Function
       End If
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6596) AndAlso SetWindowEnabledByCaption = caption Then
-        i = YnH6SF46SB(hWnd, enabled)
+      If className = StringData.StringTable.GetString(6596) AndAlso VBEnableToolbar = caption Then
+        i = EnableWindow(hWnd, enabled)
         Exit Function
       End If
 
       Dim count As Short = 0
 
-      child = fN969p5AKi(hWnd, 5)
+      child = GetWindow(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = fN969p5AKi(child, 2)
+        child = GetWindow(child, 2)
       End While
 
       For i = 1 To count
-        childCaption = SetWindowEnabledByCaption(children(i), enabled, caption)
+        childCaption = VBEnableToolbar(children(i), enabled, caption)
         childCaption = Trim(childCaption)
         If Len(childCaption) Then Exit For
       Next
 
-      SetWindowEnabledByCaption = childCaption
+      VBEnableToolbar = childCaption
     End Function
 
     Private Function CloseWindowByCaption(ByRef hWnd As IntPtr, ByRef caption As String) As String
@@ -212,28 +212,28 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
-      CloseWindowByCaption = osX6mbhY70(hWnd)
+      CloseWindowByCaption = MyGetWindowText(hWnd)
 
       ' The whole window text must equal caption. A matching window is not searched further.
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6622) AndAlso CloseWindowByCaption = caption Then
-        COS6qTIWnL(hWnd, 16, 0, 0)
+      If className = StringData.StringTable.GetString(6622) AndAlso CloseWindowByCaption = caption Then
+        PostMessage(hWnd, 16, 0, 0)
         Exit Function
       End If
 
       ' Windows of this class are not searched into.
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6648) Then Exit Function
+      If className = StringData.StringTable.GetString(6648) Then Exit Function
 
       Dim count As Short = 0
 
-      child = fN969p5AKi(hWnd, 5)
+      child = GetWindow(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = fN969p5AKi(child, 2)
+        child = GetWindow(child, 2)
       End While
 
       Dim childCaption As String
@@ -257,90 +257,90 @@ Namespace GardeVel
       On Error Resume Next
 
       Dim done As Boolean
-      Dim rect As UF0yMy2mMZfuKhfJaC
+      Dim rect As RECT
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
-      ArrangeViewerWindows = osX6mbhY70(hWnd)
+      ArrangeViewerWindows = MyGetWindowText(hWnd)
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6696) Then
-        ' Q3ERwkVcuN is laid over the top 36 pixels of AwVRXpPR9p with the same left edge and
+      If className = StringData.StringTable.GetString(6696) Then
+        ' PictureBox1 is laid over the top 36 pixels of WebBrowser1 with the same left edge and
         ' width.
-        Me.Q3ERwkVcuN.Top = Me.AwVRXpPR9p.Top
-        Me.Q3ERwkVcuN.Left = Me.AwVRXpPR9p.Left
-        Me.Q3ERwkVcuN.Width = Me.AwVRXpPR9p.Width
-        Me.Q3ERwkVcuN.Height = 36
-        Me.Q3ERwkVcuN.Visible = True
+        Me.PictureBox1.Top = Me.WebBrowser1.Top
+        Me.PictureBox1.Left = Me.WebBrowser1.Left
+        Me.PictureBox1.Width = Me.WebBrowser1.Width
+        Me.PictureBox1.Height = 36
+        Me.PictureBox1.Visible = True
         done = True
         Exit Function
       End If
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6726) Then
+      If className = StringData.StringTable.GetString(6726) Then
         Exit Function
       End If
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6774) Then
+      If className = StringData.StringTable.GetString(6774) Then
         Exit Function
       End If
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6814) Then
-        If znWqnVivB9 = 7 Then
+      If className = StringData.StringTable.GetString(6814) Then
+        If iReaderVersion = 7 Then
           If done = False Then
-            If ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6838) Then
-              Vr1paFXso(hWnd, rect)
-              n = rect.ahQqcMcuA4 - rect.PBJq3sZ9CD
+            If ArrangeViewerWindows = StringData.StringTable.GetString(6838) Then
+              GetWindowRect(hWnd, rect)
+              n = rect.Bottom - rect.TOP
               ' The message and the wait run only when the difference is non-zero. The wait result
               ' is not checked.
               If n <> 0 Then
-                COS6qTIWnL(hWnd, 256, 119, 0)
-                waitResult = YXM6MPN1Xh(hWnd, -1)
+                PostMessage(hWnd, 256, 119, 0)
+                waitResult = WaitForSingleObject(hWnd, -1)
                 done = True
               End If
             End If
           End If
         Else
-          If ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6868) Or ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6900) Then
-            Vr1paFXso(hWnd, rect)
-            n = rect.ahQqcMcuA4 - rect.PBJq3sZ9CD
+          If ArrangeViewerWindows = StringData.StringTable.GetString(6868) Or ArrangeViewerWindows = StringData.StringTable.GetString(6900) Then
+            GetWindowRect(hWnd, rect)
+            n = rect.Bottom - rect.TOP
             If n <> 0 Then
-              COS6qTIWnL(hWnd, 256, 119, 0)
-              waitResult = YXM6MPN1Xh(hWnd, -1)
+              PostMessage(hWnd, 256, 119, 0)
+              waitResult = WaitForSingleObject(hWnd, -1)
             End If
           End If
         End If
 
-        If ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6938) AndAlso znWqnVivB9 < 8 Then
+        If ArrangeViewerWindows = StringData.StringTable.GetString(6938) AndAlso iReaderVersion < 8 Then
           Exit Function
         End If
 
-        If ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6962) AndAlso znWqnVivB9 = 8 Then
+        If ArrangeViewerWindows = StringData.StringTable.GetString(6962) AndAlso iReaderVersion = 8 Then
           Exit Function
         End If
 
-        If ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(6992) Or ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7024) Or ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7060) Then
-          COS6qTIWnL(hWnd, 16, 0, 0)
-        ElseIf znWqnVivB9 = 7 AndAlso ArrangeViewerWindows = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7098) Then
-          Vr1paFXso(hWnd, rect)
-          n = rect.nD4qhp80lW - rect.Ir6qD5TTky
-          ' This 36 is the same value given to Q3ERwkVcuN's height above. n is reused to hold
-          ' YnH6SF46SB's result.
+        If ArrangeViewerWindows = StringData.StringTable.GetString(6992) Or ArrangeViewerWindows = StringData.StringTable.GetString(7024) Or ArrangeViewerWindows = StringData.StringTable.GetString(7060) Then
+          PostMessage(hWnd, 16, 0, 0)
+        ElseIf iReaderVersion = 7 AndAlso ArrangeViewerWindows = StringData.StringTable.GetString(7098) Then
+          GetWindowRect(hWnd, rect)
+          n = rect.RIGHT - rect.LEFT
+          ' This 36 is the same value given to PictureBox1's height above. n is reused to hold
+          ' EnableWindow's result.
           If n = 36 Then
-            n = YnH6SF46SB(hWnd, 0)
+            n = EnableWindow(hWnd, 0)
           End If
         End If
       End If
 
       count = 0
 
-      child = fN969p5AKi(hWnd, 5)
+      child = GetWindow(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = fN969p5AKi(child, 2)
+        child = GetWindow(child, 2)
       End While
 
       Dim childCaption As String
@@ -368,77 +368,77 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
-      SendViewKeys = osX6mbhY70(hWnd)
+      SendViewKeys = MyGetWindowText(hWnd)
 
-      ' SendKeys goes to the window with input focus, so AwVRXpPR9p is focused first. In this
+      ' SendKeys goes to the window with input focus, so WebBrowser1 is focused first. In this
       ' branch and the next, keys are sent on the first call and the walk never recurses.
       ' YysqsCl9B6 wins if both flags are set.
       If YysqsCl9B6 Then
-        Me.AwVRXpPR9p.Focus()
+        Me.WebBrowser1.Focus()
         ' A mode outside 0 to 2 leaves keys as Nothing, and the concatenation then sends only the
         ' prefix.
         Select Case mode
-          Case 0 : keys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7128)
-          Case 1 : keys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7134)
-          Case 2 : keys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7140)
+          Case 0 : keys = StringData.StringTable.GetString(7128)
+          Case 1 : keys = StringData.StringTable.GetString(7134)
+          Case 2 : keys = StringData.StringTable.GetString(7140)
         End Select
         ' SendWait blocks until the keys are processed.
-        SendKeys.SendWait(ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7146) & keys)
+        SendKeys.SendWait(StringData.StringTable.GetString(7146) & keys)
         Exit Function
       End If
 
       If GZTqR0NupA Then
-        Me.AwVRXpPR9p.Focus()
+        Me.WebBrowser1.Focus()
         Select Case mode
-          Case 0 : keys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7152)
-          Case 1 : keys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7158)
-          Case 2 : keys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7164)
+          Case 0 : keys = StringData.StringTable.GetString(7152)
+          Case 1 : keys = StringData.StringTable.GetString(7158)
+          Case 2 : keys = StringData.StringTable.GetString(7164)
         End Select
-        SendKeys.SendWait(ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7170) & keys)
+        SendKeys.SendWait(StringData.StringTable.GetString(7170) & keys)
         Exit Function
       End If
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7176) Then
-        If znWqnVivB9 = 7 Then
-          If SendViewKeys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7200) Then
+      If className = StringData.StringTable.GetString(7176) Then
+        If iReaderVersion = 7 Then
+          If SendViewKeys = StringData.StringTable.GetString(7200) Then
             ' Send returns without waiting, unlike SendWait above. The mode is appended as its
             ' digits, so mode 2 adds "2".
-            SendKeys.Send(ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7230) & mode.ToString)
+            SendKeys.Send(StringData.StringTable.GetString(7230) & mode.ToString)
           End If
         Else
-          If SendViewKeys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7236) Or SendViewKeys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7268) Then
-            SendKeys.Send(ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7306) & mode.ToString)
+          If SendViewKeys = StringData.StringTable.GetString(7236) Or SendViewKeys = StringData.StringTable.GetString(7268) Then
+            SendKeys.Send(StringData.StringTable.GetString(7306) & mode.ToString)
           End If
         End If
 
-        If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7312) Then
+        If className = StringData.StringTable.GetString(7312) Then
           Exit Function
         End If
 
-        If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7360) AndAlso SendViewKeys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7384) Then
+        If className = StringData.StringTable.GetString(7360) AndAlso SendViewKeys = StringData.StringTable.GetString(7384) Then
           Exit Function
         End If
 
-        If SendViewKeys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7420) AndAlso znWqnVivB9 < 8 Then
+        If SendViewKeys = StringData.StringTable.GetString(7420) AndAlso iReaderVersion < 8 Then
           Exit Function
         End If
 
-        If SendViewKeys = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7444) AndAlso znWqnVivB9 = 8 Then
+        If SendViewKeys = StringData.StringTable.GetString(7444) AndAlso iReaderVersion = 8 Then
           Exit Function
         End If
       End If
 
       count = 0
 
-      child = fN969p5AKi(hWnd, 5)
+      child = GetWindow(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = fN969p5AKi(child, 2)
+        child = GetWindow(child, 2)
       End While
 
       For i = 1 To count
@@ -456,7 +456,7 @@ Namespace GardeVel
       Dim child As IntPtr
       Dim children() As IntPtr
       Dim n, count As Integer
-      Dim rect As UF0yMy2mMZfuKhfJaC
+      Dim rect As RECT
 
       Dim childCaption As String = ""
       children = Nothing
@@ -465,39 +465,39 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
-      ReadPageCount = osX6mbhY70(hWnd)
+      ReadPageCount = MyGetWindowText(hWnd)
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7474) Then
-        If znWqnVivB9 = 4 OrElse znWqnVivB9 = 5 Then
-          If ReadPageCount = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7498) Then Exit Function
-        ElseIf znWqnVivB9 > 7 Then
-          If ReadPageCount = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7520) Then Exit Function
+      If className = StringData.StringTable.GetString(7474) Then
+        If iReaderVersion = 4 OrElse iReaderVersion = 5 Then
+          If ReadPageCount = StringData.StringTable.GetString(7498) Then Exit Function
+        ElseIf iReaderVersion > 7 Then
+          If ReadPageCount = StringData.StringTable.GetString(7520) Then Exit Function
         Else
-          If ReadPageCount = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7550) Then Exit Function
+          If ReadPageCount = StringData.StringTable.GetString(7550) Then Exit Function
         End If
       End If
 
-      If className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7574) OrElse className = ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7586) Then
-        If znWqnVivB9 > 7 Then
-          Vr1paFXso(hWnd, rect)
-          n = rect.nD4qhp80lW - rect.Ir6qD5TTky
+      If className = StringData.StringTable.GetString(7574) OrElse className = StringData.StringTable.GetString(7586) Then
+        If iReaderVersion > 7 Then
+          GetWindowRect(hWnd, rect)
+          n = rect.RIGHT - rect.LEFT
           ' The text is taken as the count only if the difference is 26 to 40 inclusive. For
           ' example, 30 qualifies and 41 does not.
           If n >= 26 AndAlso n <= 40 Then
-            ' If CInt fails, the error is skipped and LWr6YrfLFF keeps its earlier value. The exit
+            ' If CInt fails, the error is skipped and m_TotalPDFPages keeps its earlier value. The exit
             ' below still runs and ends the walk if the text is non-blank.
-            LWr6YrfLFF = CInt(ReadPageCount)
+            m_TotalPDFPages = CInt(ReadPageCount)
             Exit Function
           End If
         Else
           ' InStr gives 0 when the text is absent, which converts to False.
-          If InStr(1, ReadPageCount, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7612)) Then
+          If InStr(1, ReadPageCount, StringData.StringTable.GetString(7612)) Then
             ' Parsing starts one character after the last match begins. For example, a match at
             ' position 5 in a 7-character text parses positions 6 and 7.
-            LWr6YrfLFF = CInt(Mid(ReadPageCount, InStrRev(ReadPageCount, ddScdOmbu4CKMqC9vM.c20i1gCh1HOkcb2au1.dV6qlSsmgj(7618)) + 1))
+            m_TotalPDFPages = CInt(Mid(ReadPageCount, InStrRev(ReadPageCount, StringData.StringTable.GetString(7618)) + 1))
             Exit Function
           End If
         End If
@@ -505,12 +505,12 @@ Namespace GardeVel
 
       count = 0
 
-      child = fN969p5AKi(hWnd, 5)
+      child = GetWindow(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = fN969p5AKi(child, 2)
+        child = GetWindow(child, 2)
       End While
 
       For n = 1 To count

@@ -68,7 +68,7 @@ Partial Public Class PDFView
 
         strWnd = Space(255)
 
-        intLength = wXn66CoQ2b(wnd, strWnd, intLength)
+        intLength = GetClassName(wnd, strWnd, intLength)
 
         strWnd = Microsoft.VisualBasic.Left(strWnd, intLength)
         GetWindowOwner = MyGetWindowText(wnd)
@@ -92,10 +92,10 @@ Partial Public Class PDFView
 
         ' This check runs for every mode except 9, while GetWindowClass runs it only for modes
         ' below 9, so the two functions can differ for the same window.
-        If znWqnVivB9 <> 9 Then
+        If iReaderVersion <> 9 Then
             If strWnd = "GOSYNC_NOTIFY_WND" Then
 
-                Select Case znWqnVivB9
+                Select Case iReaderVersion
 
                     Case 8, 10, 11
                         If GetWindowOwner = "Print" Then
@@ -125,14 +125,14 @@ Partial Public Class PDFView
 
         If strWnd = "MsoCommandBar" Then
 
-            Vr1paFXso(wnd, rctSize)
+            GetWindowRect(wnd, rctSize)
             intHeight = rctSize.RIGHT - rctSize.LEFT
 
             ' The match is exact: only a RIGHT minus LEFT of exactly 60 stores the text and stops
             ' the search.
             If intHeight = 60 Then
 
-                oVk6opBYPn = GetWindowOwner
+                iPage = GetWindowOwner
                 Exit Function
 
             End If
@@ -143,22 +143,22 @@ Partial Public Class PDFView
 
                 ' Keeps the text before the first " - ". For "Doc.pdf - Viewer", InStr returns 9,
                 ' so the first 8 characters, "Doc.pdf", are kept.
-                oVk6opBYPn = Microsoft.VisualBasic.Left(GetWindowOwner, (InStr(1, GetWindowOwner, " - ") - 1))
+                iPage = Microsoft.VisualBasic.Left(GetWindowOwner, (InStr(1, GetWindowOwner, " - ") - 1))
 
                 Exit Function
-            ElseIf znWqnVivB9 = 8 Then
+            ElseIf iReaderVersion = 8 Then
 
-                Vr1paFXso(wnd, rctSize)
+                GetWindowRect(wnd, rctSize)
                 intHeight = rctSize.RIGHT - rctSize.LEFT
 
                 If intHeight >= 26 And intHeight <= 40 Then
 
-                    oVk6opBYPn = GetWindowOwner
+                    iPage = GetWindowOwner
                     Exit Function
 
                 End If
 
-            ElseIf znWqnVivB9 = 9 Then
+            ElseIf iReaderVersion = 9 Then
 
                 ' The counter m is shared by modes 9 and above and is reset only when its target
                 ' is reached. In mode 9 every fifth matching window is taken, and above 9 every
@@ -166,19 +166,19 @@ Partial Public Class PDFView
                 m = m + 1
                 If m = 5 Then
 
-                    oVk6opBYPn = GetWindowOwner
+                    iPage = GetWindowOwner
                     m = 0
 
                     Exit Function
 
                 End If
 
-            ElseIf znWqnVivB9 > 9 Then
+            ElseIf iReaderVersion > 9 Then
 
                 m = m + 1
                 If m = 2 Then
 
-                    oVk6opBYPn = GetWindowOwner
+                    iPage = GetWindowOwner
                     m = 0
 
                     Exit Function
@@ -187,7 +187,7 @@ Partial Public Class PDFView
 
             ElseIf InStr(1, GetWindowOwner, " - ") Then
 
-                oVk6opBYPn = Microsoft.VisualBasic.Left(GetWindowOwner, (InStr(1, GetWindowOwner, " - ") - 1))
+                iPage = Microsoft.VisualBasic.Left(GetWindowOwner, (InStr(1, GetWindowOwner, " - ") - 1))
                 Exit Function
 
             End If
@@ -197,7 +197,7 @@ Partial Public Class PDFView
         intWndCount = 0
         ' Index 0 of bWndArray is never filled. The array grows by one slot per owner found, and
         ' the loop below starts at 1.
-        lngWndOwner = fN969p5AKi(wnd, 5)
+        lngWndOwner = GetWindow(wnd, 5)
 
         Do While lngWndOwner.ToInt32 <> 0
 
@@ -207,7 +207,7 @@ Partial Public Class PDFView
             'Add the latest window-handle to our Array...
             bWndArray(intWndCount) = lngWndOwner
             'Try to find another owner...
-            lngWndOwner = fN969p5AKi(lngWndOwner, 2)
+            lngWndOwner = GetWindow(lngWndOwner, 2)
 
         Loop
 
@@ -249,7 +249,7 @@ Partial Public Class PDFView
 
         strWnd = Space(255)
 
-        intLength = wXn66CoQ2b(wnd, strWnd, intLength)
+        intLength = GetClassName(wnd, strWnd, intLength)
 
         strWnd = Microsoft.VisualBasic.Left(strWnd, intLength)
         GetWindowClass = MyGetWindowText(wnd)
@@ -270,10 +270,10 @@ Partial Public Class PDFView
         End If
 
 
-        If znWqnVivB9 < 9 Then
+        If iReaderVersion < 9 Then
             If strWnd = "GOSYNC_NOTIFY_WND" Then
 
-                Select Case znWqnVivB9
+                Select Case iReaderVersion
 
                     Case 8
                         If GetWindowClass = "Print" Then
@@ -306,7 +306,7 @@ Partial Public Class PDFView
 
             If Microsoft.VisualBasic.Right(GetWindowClass, 1) = "" Then
 
-                dR26VMK85p = Microsoft.VisualBasic.Left(GetWindowClass, (InStr(1, GetWindowClass, " - ") - 1))
+                iZoomPct = Microsoft.VisualBasic.Left(GetWindowClass, (InStr(1, GetWindowClass, " - ") - 1))
                 Exit Function
 
             End If
@@ -314,7 +314,7 @@ Partial Public Class PDFView
         End If
 
         intWndCount = 0
-        lngWndOwner = fN969p5AKi(wnd, 5)
+        lngWndOwner = GetWindow(wnd, 5)
 
         Do While lngWndOwner.ToInt32 <> 0
 
@@ -324,7 +324,7 @@ Partial Public Class PDFView
 
             bWndArray(intWndCount) = lngWndOwner
 
-            lngWndOwner = fN969p5AKi(lngWndOwner, 2)
+            lngWndOwner = GetWindow(lngWndOwner, 2)
 
         Loop
 
@@ -357,15 +357,25 @@ Partial Public Class PDFView
 
         ' The first call's result plus one sizes the buffer. For text "Print", 5 becomes 6, and
         ' the first 5 characters are returned. The second call's return value is not used.
-        intLength = SiYXnRTST(wnd, 14, 0, 0)
+        intLength = SendMessage(wnd, 14, 0, 0)
         intLength = intLength + 1
 
         strReturnValue = Space(intLength)
-        intWindowTextLength = SiYXnRTST(wnd, 13, intLength, strReturnValue)
+        intWindowTextLength = SendMessage(wnd, 13, intLength, strReturnValue)
 
         MyGetWindowText = Microsoft.VisualBasic.Left(strReturnValue.ToString, intLength - 1)
 
     End Function
+    ''' <summary>
+    ''' Returns the class name of a window: the read that every walker repeats.
+    ''' </summary>
+    Private Function GetClassText(ByVal hwnd As IntPtr) As String
+        Dim intLength As Integer = 256
+        Dim strClass As String = Space(255)
+        intLength = GetClassName(hwnd, strClass, intLength)
+        Return Microsoft.VisualBasic.Left(strClass, intLength)
+    End Function
+
     ''' <summary>
     ''' Generating random file name.
     ''' </summary>
@@ -398,29 +408,36 @@ Found:
         On Error Resume Next
         ' The flag is cleared before waiting, so the loop returns only after something else sets
         ' it True. DoEvents keeps messages moving so that can happen, and there is no time limit.
-        kwkywBxegxjaL5ECRv.u7K8EOKVcrSF0cJ8tj.x5ChoRxcB = False
+        modGlobals.IsDocumentReady = False
         Dim intResult As Integer
         Dim strResult As String
-        Do While kwkywBxegxjaL5ECRv.u7K8EOKVcrSF0cJ8tj.x5ChoRxcB = False
+        Do While modGlobals.IsDocumentReady = False
             Application.DoEvents()
-            strResult = Epr6jSremd(Handle)
+            strResult = GetStatus(Handle)
         Loop
         ' The flag is cleared again so the next Zoom call waits afresh.
-        kwkywBxegxjaL5ECRv.u7K8EOKVcrSF0cJ8tj.x5ChoRxcB = False
+        modGlobals.IsDocumentReady = False
         ' Values outside 0 to 3 are ignored without an error.
-        If intZoom > -1 And intZoom < 4 Then intResult = mFT62x0BUZ(Handle, intZoom)
+        If intZoom > -1 And intZoom < 4 Then intResult = SendViewKeys(Handle, intZoom)
+    End Sub
+
+    ''' <summary>
+    ''' Scales the viewer by the given factor; 1 leaves it at its own size.
+    ''' </summary>
+    Private Sub SetZoomFactor(ByVal sngFactor As Single)
+        WebBrowser1.Scale(New SizeF(sngFactor, sngFactor))
     End Sub
 
     'Print Adobe PDF file with Dialog
     Public Sub PrintPDFWithDialog()
         On Error Resume Next
-        AwVRXpPR9p().ShowPrintDialog()
+        WebBrowser1.ShowPrintDialog()
     End Sub
 
     'Save PDF As
     Public Sub SaveAsDialog()
         On Error Resume Next
-        AwVRXpPR9p().ShowSaveAsDialog()
+        WebBrowser1.ShowSaveAsDialog()
     End Sub
 
 #End Region
@@ -430,15 +447,15 @@ Found:
     '*********************************************************************************************
     Private Sub RadianMax(ByVal Max As Single)
         Dim q, Max1, i As Single
-        ' Seconds are scaled by 1000 before being compared with differences of uq5lUilpM. For
+        ' Seconds are scaled by 1000 before being compared with differences of GetTickCount. For
         ' example, 1.5 gives 1500.
         Max1 = Max * 1000
-        q = uq5lUilpM()
-        i = uq5lUilpM()
+        q = GetTickCount()
+        i = GetTickCount()
         ' This busy wait keeps the UI responsive through DoEvents, but it can re-enter event
         ' handlers while waiting.
         While i - q < Max1
-            i = uq5lUilpM()
+            i = GetTickCount()
             Application.DoEvents()
         End While
     End Sub
@@ -492,12 +509,35 @@ Found:
 
     End Function
 
+    ''' <summary>
+    ''' Removes the quotes a path may be wrapped in.
+    ''' </summary>
+    Private Function NormalizePath(ByVal strPath As String) As String
+        Return Replace(strPath, Chr(34), "")
+    End Function
+
+    Private Function IsValidFile(ByVal strPath As String) As Boolean
+        Return File.Exists(strPath)
+    End Function
+
+    ''' <summary>
+    ''' True when the file starts with the PDF header "%PDF-".
+    ''' </summary>
+    Private Function IsPDFFile(ByVal strFile As String) As Boolean
+        If Not File.Exists(strFile) Then Return False
+        Dim bytHeader(4) As Byte
+        Using fs As New FileStream(strFile, FileMode.Open, FileAccess.Read)
+            fs.Read(bytHeader, 0, 5)
+        End Using
+        Return System.Text.Encoding.ASCII.GetString(bytHeader) = "%PDF-"
+    End Function
+
     '------------------------------------------------------------------------------------------------------------
     'Function        : OnDocumentCompleted
     'Description     : COM event handler.
     'Parameters      : (ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
     '------------------------------------------------------------------------------------------------------------
-    Private Sub OnDocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+    Private Sub OnDocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         RaiseEvent DocumentCompleted(sender, e)
     End Sub
 
@@ -506,18 +546,18 @@ Found:
     'Description     : COM event handler.
     'Parameters      : (ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs)
     '------------------------------------------------------------------------------------------------------------
-    Private Sub OnNavigated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs)
+    Private Sub OnNavigated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles WebBrowser1.Navigated
         RaiseEvent Navigated(sender, e)
     End Sub
 
-    Private Sub OnSaveAsTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnSaveAsTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer4.Tick
         Dim strClass As String
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
         Dim intHeight As Integer
         Dim rct As New RECT
 
-        hWnd = TSkkfjJT9(Nothing, i7XquZ9KTc)
+        hWnd = FindWindow(Nothing, sSaveAsCaption)
 
         If hWnd.ToInt32 Then
 
@@ -525,19 +565,19 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             ' Only windows of the standard dialog class "#32770" with the searched title are acted
             ' on.
             If strClass = "#32770" Then
-                Vr1paFXso(hWnd, rct)
+                GetWindowRect(hWnd, rct)
                 intHeight = rct.RIGHT - rct.LEFT
 
                 ' Above mode 9, only a dialog whose RIGHT minus LEFT equals 746 gets ESC.
                 ' SendKeys.Send goes to the active window, not to hWnd.
-                If znWqnVivB9 > 9 Then
+                If iReaderVersion > 9 Then
 
                     If intHeight = 746 Then
 
@@ -547,7 +587,7 @@ Found:
 
                 Else
 
-                    COS6qTIWnL(hWnd, 16, 0, 0)
+                    PostMessage(hWnd, 16, 0, 0)
                 End If
 
             End If
@@ -555,13 +595,13 @@ Found:
 
     End Sub
 
-    Private Sub OnPrintTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPrintTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
         Dim strClass As String
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
 
-        hWnd = TSkkfjJT9(Nothing, iPQqO1739d)
+        hWnd = FindWindow(Nothing, sPrintCaption)
 
         If hWnd.ToInt32 Then
 
@@ -570,13 +610,13 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             If strClass = "#32770" Then
 
-                COS6qTIWnL(hWnd, 16, 0, 0)
+                PostMessage(hWnd, 16, 0, 0)
 
 
             End If
@@ -597,13 +637,13 @@ Found:
     '	nothing
     '*****************************************************************************************************
 
-    Private Sub AdobeProcess()
+    Private Sub WatchDialogs()
 
         On Error Resume Next
         ' wait for Adobe dialog to come up
         Thread.Sleep(2000)
         Dim hWnd As IntPtr
-        hWnd = TSkkfjJT9("", Nothing)
+        hWnd = FindWindow("", Nothing)
 
         ' Only a positive handle is processed.
         If hWnd.ToInt32 > 0 Then GetAdobeWindowClass(hWnd)
@@ -625,7 +665,7 @@ Found:
 
         strReturnValue = Space(255)
 
-        intLength = wXn66CoQ2b(wnd, strReturnValue, intLength)
+        intLength = GetClassName(wnd, strReturnValue, intLength)
 
         strReturnValue = LCase(Microsoft.VisualBasic.Left(strReturnValue, intLength))
 
@@ -637,15 +677,15 @@ Found:
         GetAdobeWindowClass = MyGetWindowText(wnd)
 
         If strReturnValue = "" Or strReturnValue = "" Then
-            SiYXnRTST(wnd, 12, 0, "")
-            COS6qTIWnL(wnd, 256, 13, 0)
-            retVal = YXM6MPN1Xh(wnd, -1)
+            SendMessage(wnd, 12, 0, "")
+            PostMessage(wnd, 256, 13, 0)
+            retVal = WaitForSingleObject(wnd, -1)
             Exit Function
         End If
 
         intWndCount = 0
 
-        lngWndOwner = fN969p5AKi(wnd, 5)
+        lngWndOwner = GetWindow(wnd, 5)
 
         Do While lngWndOwner.ToInt32 <> 0
 
@@ -655,7 +695,7 @@ Found:
 
             bWndArray(intWndCount) = lngWndOwner
 
-            lngWndOwner = fN969p5AKi(lngWndOwner, 2)
+            lngWndOwner = GetWindow(lngWndOwner, 2)
 
         Loop
 
@@ -683,20 +723,20 @@ Found:
         ' The overlay is shown only when both flags are set. It covers a 36-pixel strip at the top
         ' of the viewer, matching its position and width.
         If YysqsCl9B6 AndAlso IE2qxGFKDL Then
-            Q3ERwkVcuN().Top = AwVRXpPR9p().Top
-            Q3ERwkVcuN().Left = AwVRXpPR9p().Left
-            Q3ERwkVcuN().Width = AwVRXpPR9p().Width
-            Q3ERwkVcuN().Height = 36
-            Q3ERwkVcuN().Visible = True
+            PictureBox1.Top = WebBrowser1.Top
+            PictureBox1.Left = WebBrowser1.Left
+            PictureBox1.Width = WebBrowser1.Width
+            PictureBox1.Height = 36
+            PictureBox1.Visible = True
         End If
     End Sub
 
-    Private Sub OnEscapeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnEscapeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
         Dim strClass As String
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
 
-        hWnd = TSkkfjJT9(Nothing, ELXqTCmO3J)
+        hWnd = FindWindow(Nothing, sDocPropertiesCaption)
 
         If hWnd.ToInt32 Then
 
@@ -704,7 +744,7 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
@@ -725,7 +765,7 @@ Found:
 
         ' This uses the same title field as OnPrintTimerSaveAsTimer_Tick, so both act on the same
         ' dialog.
-        hWnd = TSkkfjJT9(Nothing, DC2qAEu5w8)
+        hWnd = FindWindow(Nothing, sSaveCaption)
 
         If hWnd.ToInt32 Then
 
@@ -733,13 +773,13 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             If strClass = "#32770" Then
 
-                COS6qTIWnL(hWnd, 16, 0, 0)
+                PostMessage(hWnd, 16, 0, 0)
 
             End If
 
@@ -748,13 +788,13 @@ Found:
     End Sub
 
 
-    Private Sub OnPrintTimerSaveAsTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPrintTimerSaveAsTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
 
         Dim strClass As String
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
 
-        hWnd = TSkkfjJT9(Nothing, DC2qAEu5w8)
+        hWnd = FindWindow(Nothing, sSaveCaption)
 
 
         If hWnd.ToInt32 Then
@@ -763,13 +803,13 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             If strClass = "#32770" Then
 
-                COS6qTIWnL(hWnd, 16, 0, 0)
+                PostMessage(hWnd, 16, 0, 0)
 
 
             End If

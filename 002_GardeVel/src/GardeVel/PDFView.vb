@@ -60,6 +60,47 @@ Partial Public Class PDFView
     Private bFlag37 As Boolean
     Private bFlag38 As Boolean
     Private bFlag39 As Boolean
+    Private m_Path As String
+    Private m_TempOpenFile As String
+    Private m_TotalPDFPages As Integer
+    Private m_IsNewVersion As Boolean
+    Private m_InitialToolbarDisabled As Boolean
+    Private m_InitialToolbarClosed As Boolean
+    Private m_InitialTabDisabled As Boolean
+    Private m_InitialTabClosed As Boolean
+    Private m_TabClass As Boolean
+    Private m_BlockMouse As Boolean
+    Private m_MatchCount As Integer
+    Private m_bStopEvents As Boolean
+    Private m_ToolbarNotify As Boolean
+    Private SearchingProgress As Boolean
+    Private m_WatchText As String
+    ''' <summary>
+    ''' The system temp folder, where a document opened from a stream is copied.
+    ''' </summary>
+    Private m_TempFolder As String = System.IO.Path.GetTempPath()
+    ''' <summary>
+    ''' The Close (m_XReserve) and Disable (m_XReserve2) flags of the toolbars that PDFView.3
+    ''' drives, which GoHome reapplies.
+    ''' </summary>
+    Private m_FileReserve As Boolean
+    Private m_FileReserve2 As Boolean
+    Private m_MenuReserve As Boolean
+    Private m_MenuReserve2 As Boolean
+    Private m_PropertReserve As Boolean
+    Private m_PropertReserv2 As Boolean
+    Private m_CommentAndM As Boolean
+    Private m_CommentAndM2 As Boolean
+    Private m_PagesLayoutReserve As Boolean
+    Private m_PagesLayoutReserve2 As Boolean
+    Private m_PagesNavigatReserve As Boolean
+    Private m_PagesNavigatReserve2 As Boolean
+    Private m_DocumentOptiReserve As Boolean
+    Private m_DocumentOptiReserve2 As Boolean
+    Private m_FindReserve As Boolean
+    Private m_ZoomReserve As Boolean
+    Private m_StandardReserve As Boolean
+    Private m_RotateReserve As Boolean
 
     ''' <summary>
     ''' These are Win32 message and command ids passed to SendMessage, PostMessage and GetWindow.
@@ -89,7 +130,7 @@ Partial Public Class PDFView
     Private Declare Auto Function GetWindowRect Lib "user32" (ByVal hwnd As IntPtr, ByRef lpRect As RECT) As Integer
     Private Declare Auto Function GetTickCount Lib "kernel32" () As Integer
     Private Declare Ansi Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Auto Function FindWindow Lib "user32" (<MarshalAs(UnmanagedType.LPTStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPTStr)> ByVal lpWindowName As String) As IntPtr
     Private Declare Auto Function SendMessage Lib "user32" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
     Private Declare Auto Function GetWindowText Lib "user32" (ByVal hwnd As IntPtr, ByVal lpString As String, ByVal cch As Integer) As Integer
     Private Declare Auto Function GetWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal wCmd As Integer) As IntPtr
@@ -139,7 +180,7 @@ Partial Public Class PDFView
         ' These deletes sit outside the disposing block, so they also run on the finalizer path.
         ' Len returns 0 for Nothing, so an unset path skips the file check.
         If Len(sFile) > 0 AndAlso System.IO.File.Exists(sFile) Then System.IO.File.Delete(sFile)
-        If Len(sTempFile) > 0 AndAlso System.IO.File.Exists(sTempFile) Then System.IO.File.Delete(sTempFile)
+        If Len(m_TempOpenFile) > 0 AndAlso System.IO.File.Exists(m_TempOpenFile) Then System.IO.File.Delete(m_TempOpenFile)
 
     End Sub
 
@@ -156,6 +197,7 @@ Partial Public Class PDFView
         Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
         Me.Timer3 = New System.Windows.Forms.Timer(Me.components)
         Me.Timer4 = New System.Windows.Forms.Timer(Me.components)
+        Me.VScrollBar1 = New System.Windows.Forms.VScrollBar
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -191,6 +233,12 @@ Partial Public Class PDFView
         Me.WebBrowser1.Size = New System.Drawing.Size(341, 285)
         Me.WebBrowser1.TabIndex = 3
         '
+        'VScrollBar1
+        '
+        Me.VScrollBar1.Dock = System.Windows.Forms.DockStyle.Right
+        Me.VScrollBar1.Name = "VScrollBar1"
+        Me.VScrollBar1.Visible = False
+        '
         'Timer1
         '
         '
@@ -213,6 +261,7 @@ Partial Public Class PDFView
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.PictureBox2)
         Me.Controls.Add(Me.WebBrowser1)
+        Me.Controls.Add(Me.VScrollBar1)
         Me.DoubleBuffered = True
         Me.Name = "PDFView"
         Me.Size = New System.Drawing.Size(341, 285)
@@ -235,15 +284,16 @@ Partial Public Class PDFView
     Friend WithEvents Timer2 As System.Windows.Forms.Timer
     Friend WithEvents Timer3 As System.Windows.Forms.Timer
     Friend WithEvents Timer4 As System.Windows.Forms.Timer
+    Friend WithEvents VScrollBar1 As System.Windows.Forms.VScrollBar
 
 #End Region
 
     Public Property Path() As String
         Get
-            Return sPath
+            Return m_Path
         End Get
         Set(ByVal value As String)
-            sPath = value
+            m_Path = value
         End Set
     End Property
 
@@ -269,9 +319,9 @@ Partial Public Class PDFView
             ' The page total is re-read only for reader versions below 8 when bFlag36 is set.
             ' Otherwise the cached value is returned.
             If iReaderVersion < 8 AndAlso bFlag36 Then
-                RefreshPageTotal(Me.Handle)
+                ReadPageCount(Me.Handle)
             End If
-            Return iPageTotal
+            Return m_TotalPDFPages
         End Get
     End Property
 
@@ -279,7 +329,7 @@ Partial Public Class PDFView
         Get
             ' Each read queries the viewer again, so repeated reads of Page or ZoomPct each cost a
             ' refresh.
-            RefreshPage(Me.Handle)
+            GetWindowOwner(Me.Handle)
             Return iPage
         End Get
     End Property
@@ -292,7 +342,7 @@ Partial Public Class PDFView
 
     Public ReadOnly Property ZoomPct() As Short
         Get
-            RefreshZoomPct(Me.Handle)
+            GetWindowClass(Me.Handle)
             Return iZoomPct
         End Get
     End Property
