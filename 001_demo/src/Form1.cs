@@ -839,6 +839,8 @@ namespace demo
 			bool result;
 			
 			strFilePath = @"C:\Program Files (x86)\GardeVel Software Inc\PDF Viewer .NET";
+			// The samples' folder on this machine, where it is not the default above.
+			strFilePath = Environment.GetEnvironmentVariable("PDFVIEWER_SAMPLES") ?? strFilePath;
 			PdfView1.Path = strFilePath + @"\pdfvnet.pdf";
 			result = PdfView1.OpenPDF();
 			if (!result)
@@ -864,9 +866,13 @@ namespace demo
 		}
 		
 		//OPEN PDF file
-		private void Button1_Click(System.Object eventSender, System.EventArgs eventArgs)
+		private void Button1_Click_1(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			
+			if (OpenFileDialog1.ShowDialog() == DialogResult.OK)
+			{
+				PdfView1.OpenPDF(OpenFileDialog1.FileName);
+				Text = "PDF Viewer .NET Demo  - " + PdfView1.Path;
+			}
 		}
 		
 		//PRINT PDF file
@@ -885,6 +891,26 @@ namespace demo
 			System.Threading.Thread.Sleep(2000);
 			PdfView1.CloseReader();
 			
+		}
+		
+		//ZOOM
+		private void Button5_Click(System.Object eventSender, System.EventArgs eventArgs)
+		{
+			string zoom = Interaction.InputBox("Zoom percentage", "PDFViewer .NET Demo", "100");
+			if (Information.IsNumeric(zoom))
+			{
+				PdfView1.SetZoomPct(Convert.ToInt16(zoom));
+			}
+		}
+		
+		//PAGE NUMBER
+		private void Button6_Click(System.Object eventSender, System.EventArgs eventArgs)
+		{
+			string page = Interaction.InputBox("Page number", "PDFViewer .NET Demo", "1");
+			if (Information.IsNumeric(page))
+			{
+				PdfView1.SetPageNo(Convert.ToInt32(page));
+			}
 		}
 		
 		//HOME
@@ -986,7 +1012,7 @@ namespace demo
 			System.Text.StringBuilder sb = new System.Text.StringBuilder();
 			float width, height;
 			string fieldvalue;
-			foreach (DictionaryEntry de in reader.AcroFields.Fields)
+			foreach (var de in reader.AcroFields.Fields)
 			{
 				fieldname = de.Key.ToString();
 				fieldvalue = reader.AcroFields.GetField(fieldname);
@@ -1118,7 +1144,7 @@ namespace demo
 			cb.BeginText();
 			
 			cb.SetFontAndSize(bf, 50);
-			cb.SetColorFill(iTextSharp.text.Color.ORANGE);
+			cb.SetColorFill(iTextSharp.text.BaseColor.Orange);
 			cb.ShowTextAligned(PdfContentByte.ALIGN_CENTER, "This is page 1", 250, 400, 45);
 			cb.EndText();
 			cb.RestoreState();
@@ -1128,7 +1154,7 @@ namespace demo
 			cb.SetGState(gs);
 			cb.BeginText();
 			cb.SetFontAndSize(bf, 50);
-			cb.SetColorFill(iTextSharp.text.Color.RED);
+			cb.SetColorFill(iTextSharp.text.BaseColor.Red);
 			cb.ShowTextAligned(PdfContentByte.ALIGN_CENTER, "This is page 2", 250, 400, 45);
 			cb.EndText();
 			cb.RestoreState();
@@ -1159,14 +1185,14 @@ namespace demo
 				PdfAnnotation annot;
 				iTextSharp.text.Rectangle rect = new iTextSharp.text.Rectangle(100, 500, 120, 520);
 				annot = PdfAnnotation.CreateText(stamper.Writer, rect, "Comments", "This is page 1", false, "Comments");
-				annot.Color = iTextSharp.text.Color.RED;
+				annot.Color = iTextSharp.text.BaseColor.Red;
 
                 //Add to PAGE 1
                 stamper.AddAnnotation(annot, 1);
 				
 				
 				annot = PdfAnnotation.CreateText(stamper.Writer, rect, "Help", "This is page 2", false, "Help");
-				annot.Color = iTextSharp.text.Color.GREEN;
+				annot.Color = iTextSharp.text.BaseColor.Green;
 				stamper.AddAnnotation(annot, 2);
 				
 				
@@ -1237,7 +1263,7 @@ namespace demo
 			{
 				PdfReader reader = new PdfReader(sourcePDF);   // PdfReader
 				byte[] pageContent;                         // ByteArray
-				PRTokeniser tokenizer;                      // iText library
+				PrTokeniser tokenizer;                      // iText library
 				int tokenType = -1;                         // Token type
 				string stringValue = string.Empty;          // Token value
 				
@@ -1263,7 +1289,7 @@ namespace demo
 					pageContent = reader.GetPageContent(pageIndex); // Load it into ByteArray
 					if (!Information.IsNothing(pageContent))
 					{
-						tokenizer = new PRTokeniser(pageContent);   // Create iText's tokenizer
+						tokenizer = new PrTokeniser(pageContent);   // Create iText's tokenizer
 						
 						//*****************************************************
 						//'Parse text
@@ -1273,15 +1299,15 @@ namespace demo
 							tokenType = tokenizer.TokenType;      // Get the token type
 							stringValue = tokenizer.StringValue;   // Get the token value
 							
-							if ((tokenType == PRTokeniser.TK_STRING))
+							if ((tokenType == PrTokeniser.TK_STRING))
 							{
 								sb.Append(tokenizer.StringValue);   // If the token type is STRING, append it to our result StringBuilder and Here comes your token
 							}
-							else if (TJ_SpaceOn && (tokenType == PRTokeniser.TK_NUMBER) && string.Equals(stringValue, TJ_Minus.ToString()))
+							else if (TJ_SpaceOn && (tokenType == PrTokeniser.TK_NUMBER) && string.Equals(stringValue, TJ_Minus.ToString()))
 							{
 								sb.Append(" ");    // If the token type is NUMBER, we want the '-600' value and add a ' ' to the parsed string when it happens
 							}
-							else if (TJ_SpaceOn && (tokenType == PRTokeniser.TK_OTHER) && string.Equals(stringValue, "TJ"))
+							else if (TJ_SpaceOn && (tokenType == PrTokeniser.TK_OTHER) && string.Equals(stringValue, "TJ"))
 							{
 								sb.Append(" "); // space after a TJ operator
 							}
