@@ -189,6 +189,12 @@ int EnableWindow(long hwnd, int enable)
     return was_disabled;
 }
 
+int IsWindowEnabled(long hwnd)
+{
+    Wnd *w = find(hwnd);
+    return w != NULL && w->enabled;
+}
+
 /* The caller's RECT: LEFT, TOP, RIGHT, Bottom. */
 int GetWindowRect(long hwnd, int *rect)
 {
