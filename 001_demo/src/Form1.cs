@@ -1109,6 +1109,8 @@ namespace demo
 			cb.RestoreState();
 			
 			stamper.Close();
+			// The iTextSharp port's PdfStamper leaves the output stream open.
+			outputStream.Close();
 			
 			Interaction.MsgBox("Watermark image added to pages 1 and 2", MsgBoxStyle.OkOnly);
 			
@@ -1160,6 +1162,7 @@ namespace demo
 			cb.RestoreState();
 			
 			stamper.Close();
+			outputStream.Close();
 			
 			Interaction.MsgBox("Text added to pages 1 and 2", MsgBoxStyle.OkOnly);
 			
@@ -1198,6 +1201,7 @@ namespace demo
 				
 				
 				stamper.Close();
+				fs.Close();
 				
 				reader.Close();
 				

@@ -81,9 +81,10 @@ namespace Mono.WebKit
 			Go (Blank);
 		}
 
+		// The reader keeps the document it shows, and its page.
 		public void Reload ()
 		{
-			Show (current >= 0 ? history [current] : Blank);
+			Show (current >= 0 ? history [current] : Blank, false);
 		}
 
 		public void Reload (ReloadOption option)
@@ -118,7 +119,7 @@ namespace Mono.WebKit
 			return url;
 		}
 
-		void Show (string address)
+		void Show (string address, bool load = true)
 		{
 			var started = new LoadStartedEventArgs (address, "");
 			if (LoadStarted != null)
@@ -126,7 +127,8 @@ namespace Mono.WebKit
 			if (started.Cancel)
 				return;
 			Uri uri;
-			ReaderLoad (Uri.TryCreate (address, UriKind.Absolute, out uri) && uri.IsFile && File.Exists (uri.LocalPath) ? address : null);
+			if (load)
+				ReaderLoad (Uri.TryCreate (address, UriKind.Absolute, out uri) && uri.IsFile && File.Exists (uri.LocalPath) ? address : null);
 			if (LoadCommited != null)
 				LoadCommited (this, new LoadCommitedEventArgs (address));
 			if (loadFinished != null)
