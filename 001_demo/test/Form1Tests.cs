@@ -208,6 +208,8 @@ public class Form1Tests
 			demo.Start();
 			demo.Click("Button7");
 			Assert.False(demo.Form.Visible);
+			// The quit that Exit posts ends a message loop, as it ends the program's.
+			Application.Run();
 		}
 	}
 }
