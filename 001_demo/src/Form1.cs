@@ -9,6 +9,8 @@ using Microsoft.VisualBasic;
 using iTextSharp.text;
 using iTextSharp.text.pdf;
 using GardeVel;
+// The iTextSharp port spells the tokeniser PrTokeniser.
+using PRTokeniser = iTextSharp.text.pdf.PrTokeniser;
 
 
 namespace demo
@@ -1267,7 +1269,7 @@ namespace demo
 			{
 				PdfReader reader = new PdfReader(sourcePDF);   // PdfReader
 				byte[] pageContent;                         // ByteArray
-				PrTokeniser tokenizer;                      // iText library
+				PRTokeniser tokenizer;                      // iText library
 				int tokenType = -1;                         // Token type
 				string stringValue = string.Empty;          // Token value
 				
@@ -1293,7 +1295,7 @@ namespace demo
 					pageContent = reader.GetPageContent(pageIndex); // Load it into ByteArray
 					if (!Information.IsNothing(pageContent))
 					{
-						tokenizer = new PrTokeniser(pageContent);   // Create iText's tokenizer
+						tokenizer = new PRTokeniser(pageContent);   // Create iText's tokenizer
 						
 						//*****************************************************
 						//'Parse text
@@ -1303,15 +1305,15 @@ namespace demo
 							tokenType = tokenizer.TokenType;      // Get the token type
 							stringValue = tokenizer.StringValue;   // Get the token value
 							
-							if ((tokenType == PrTokeniser.TK_STRING))
+							if ((tokenType == PRTokeniser.TK_STRING))
 							{
 								sb.Append(tokenizer.StringValue);   // If the token type is STRING, append it to our result StringBuilder and Here comes your token
 							}
-							else if (TJ_SpaceOn && (tokenType == PrTokeniser.TK_NUMBER) && string.Equals(stringValue, TJ_Minus.ToString()))
+							else if (TJ_SpaceOn && (tokenType == PRTokeniser.TK_NUMBER) && string.Equals(stringValue, TJ_Minus.ToString()))
 							{
 								sb.Append(" ");    // If the token type is NUMBER, we want the '-600' value and add a ' ' to the parsed string when it happens
 							}
-							else if (TJ_SpaceOn && (tokenType == PrTokeniser.TK_OTHER) && string.Equals(stringValue, "TJ"))
+							else if (TJ_SpaceOn && (tokenType == PRTokeniser.TK_OTHER) && string.Equals(stringValue, "TJ"))
 							{
 								sb.Append(" "); // space after a TJ operator
 							}
