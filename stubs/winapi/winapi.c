@@ -14,14 +14,12 @@
 #include <string.h>
 #include <time.h>
 
-#define WM_DESTROY 2
 #define WM_SETTEXT 12
 #define WM_GETTEXT 13
 #define WM_GETTEXTLENGTH 14
 #define WM_CLOSE 16
 #define WM_KEYDOWN 256
 #define VK_RETURN 13
-#define GW_HWNDFIRST 0
 #define GW_HWNDNEXT 2
 #define GW_CHILD 5
 #define BASE 0x7F000000L
@@ -89,11 +87,7 @@ long GetWindow(long hwnd, int cmd)
     Wnd *w = find(hwnd);
     if (w == NULL)
         return cmd == GW_CHILD ? next_open(0, 0) : 0;
-    if (cmd == GW_HWNDNEXT)
-        return next_open((int)(hwnd - BASE), w->top);
-    if (cmd == GW_HWNDFIRST)
-        return next_open(0, w->top);
-    return 0;
+    return cmd == GW_HWNDNEXT ? next_open((int)(hwnd - BASE), w->top) : 0;
 }
 
 long FindWindow(const char *cls, const char *name)
