@@ -19,13 +19,13 @@ Namespace GardeVel
             strFindWindow = vbNullString
             ' The three class names are tried in order and the first non-zero handle wins. Later
             ' names are searched only when earlier ones find nothing.
-            fhWnd = FindWindow(strFindWindow, ".A&crobat")
+            fhWnd = TSkkfjJT9(strFindWindow, ".A&crobat")
             If fhWnd.ToInt32 = 0 Then
                 strFindWindow = vbNullString
-                fhWnd = FindWindow(strFindWindow, ".B&rowseUIWndClass")
+                fhWnd = TSkkfjJT9(strFindWindow, ".B&rowseUIWndClass")
                 If fhWnd.ToInt32 = 0 Then
                     strFindWindow = vbNullString
-                    fhWnd = FindWindow(strFindWindow, "Acrobat:mainFrame")
+                    fhWnd = TSkkfjJT9(strFindWindow, "Acrobat:mainFrame")
                 End If
             End If
             If fhWnd.ToInt32 = 0 Then
@@ -34,8 +34,8 @@ Namespace GardeVel
             End If
             ' The result comes only from the second call; the first call's return value is
             ' overwritten.
-            ReturnValue = SendMessage(fhWnd, 16, 0, CStr(0))
-            ReturnValue = SendMessage(fhWnd, 2, 0, CStr(0))
+            ReturnValue = SiYXnRTST(fhWnd, 16, 0, CStr(0))
+            ReturnValue = SiYXnRTST(fhWnd, 2, 0, CStr(0))
             ' A zero return is reported as success.
             If ReturnValue = 0 Then
                 CloseAcrobat = True
@@ -53,22 +53,22 @@ Namespace GardeVel
             ' iReaderVersion picks the window name to search for; 6, 7 and 8 use the same one.
             Select Case iReaderVersion
                 Case 4
-                    fhWnd = FindWindow("ACROBAT READ", vbNullString)
+                    fhWnd = TSkkfjJT9("ACROBAT READ", vbNullString)
                 Case 5
-                    fhWnd = FindWindow("Reader:mainFrame", vbNullString)
+                    fhWnd = TSkkfjJT9("Reader:mainFrame", vbNullString)
                 Case 6, 7
-                    fhWnd = FindWindow("AcrobatSDIWindow", vbNullString)
+                    fhWnd = TSkkfjJT9("AcrobatSDIWindow", vbNullString)
                 Case 8
-                    fhWnd = FindWindow("AcrobatSDIWindow", vbNullString)
+                    fhWnd = TSkkfjJT9("AcrobatSDIWindow", vbNullString)
                 Case Else
-                    fhWnd = FindWindow("ACROREAD/AcrobatSDIWindow", vbNullString)
+                    fhWnd = TSkkfjJT9("ACROREAD/AcrobatSDIWindow", vbNullString)
             End Select
             If fhWnd.ToInt32 = 0 Then
                 CloseReader = False
                 Exit Function
             End If
-            ReturnValue = SendMessage(fhWnd, 16, 0, CStr(0))
-            ReturnValue = SendMessage(fhWnd, 2, 0, CStr(0))
+            ReturnValue = SiYXnRTST(fhWnd, 16, 0, CStr(0))
+            ReturnValue = SiYXnRTST(fhWnd, 2, 0, CStr(0))
             ' Above 7, every process with this name is killed, not just the one owning the window
             ' found. This is reached only when a window was found.
             If iReaderVersion > 7 Then
@@ -122,7 +122,7 @@ Namespace GardeVel
             szClsName = Space(255)
             ' The result is trimmed to the returned length so the padding spaces are not compared
             ' against class names.
-            nameLen = GetClassName(hwnd, szClsName, nameLen)
+            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
             SetStartPage = MyGetWindowText(hwnd)
@@ -154,7 +154,7 @@ Namespace GardeVel
             Dim i As Integer
             Dim strStartPage As String
             If szClsName = "AVL_AVPageView" Then
-                GetWindowRect(hwnd, recRectangle)
+                Vr1paFXso(hwnd, recRectangle)
                 i = recRectangle.RIGHT - recRectangle.LEFT
 
                 ' Only a window whose two rectangle fields differ by exactly 60 takes the start
@@ -163,29 +163,29 @@ Namespace GardeVel
                     strStartPage = CStr(StartPage)
                     ' The same three-call sequence is used in every branch that sets the page, and
                     ' each branch exits right after it, so at most one window per call is changed.
-                    SendMessage(hwnd, 12, 0, strStartPage)
-                    PostMessage(hwnd, 256, 13, 0)
-                    i = WaitForSingleObject(hwnd, -1)
+                    SiYXnRTST(hwnd, 12, 0, strStartPage)
+                    COS6qTIWnL(hwnd, 256, 13, 0)
+                    i = YXM6MPN1Xh(hwnd, -1)
                     Exit Function
                 End If
             ElseIf szClsName = "msctls_trackbar32" Then
                 If InStr(SetStartPage, "Document") <> 0 Then
                     strStartPage = CStr(StartPage)
-                    SendMessage(hwnd, 12, 0, strStartPage)
-                    PostMessage(hwnd, 256, 13, 0)
-                    i = WaitForSingleObject(hwnd, -1)
+                    SiYXnRTST(hwnd, 12, 0, strStartPage)
+                    COS6qTIWnL(hwnd, 256, 13, 0)
+                    i = YXM6MPN1Xh(hwnd, -1)
                     Exit Function
                 End If
             ElseIf szClsName = "msctls_statusbar32" OrElse szClsName = "AVL_AVRenderView" Then
                 If iReaderVersion = 8 Then
-                    GetWindowRect(hwnd, recRectangle)
+                    Vr1paFXso(hwnd, recRectangle)
                     i = recRectangle.RIGHT - recRectangle.LEFT
                     ' For 8 the accepted difference is 26 to 40 inclusive.
                     If i >= 26 AndAlso i <= 40 Then
                         strStartPage = CStr(StartPage)
-                        SendMessage(hwnd, 12, 0, strStartPage)
-                        PostMessage(hwnd, 256, 13, 0)
-                        i = WaitForSingleObject(hwnd, -1)
+                        SiYXnRTST(hwnd, 12, 0, strStartPage)
+                        COS6qTIWnL(hwnd, 256, 13, 0)
+                        i = YXM6MPN1Xh(hwnd, -1)
                         Exit Function
                     End If
                 ElseIf iReaderVersion = 9 Then
@@ -195,9 +195,9 @@ Namespace GardeVel
                     j += 1
                     If j = 5 Then
                         strStartPage = CStr(StartPage)
-                        SendMessage(hwnd, 12, 0, strStartPage)
-                        PostMessage(hwnd, 256, 13, 0)
-                        i = WaitForSingleObject(hwnd, -1)
+                        SiYXnRTST(hwnd, 12, 0, strStartPage)
+                        COS6qTIWnL(hwnd, 256, 13, 0)
+                        i = YXM6MPN1Xh(hwnd, -1)
                         j = 0
                         Exit Function
                     End If
@@ -207,31 +207,31 @@ Namespace GardeVel
                     j += 1
                     If j = 2 Then
                         strStartPage = CStr(StartPage)
-                        SendMessage(hwnd, 12, 0, strStartPage)
-                        PostMessage(hwnd, 256, 13, 0)
-                        i = WaitForSingleObject(hwnd, -1)
+                        SiYXnRTST(hwnd, 12, 0, strStartPage)
+                        COS6qTIWnL(hwnd, 256, 13, 0)
+                        i = YXM6MPN1Xh(hwnd, -1)
                         j = 0
                         Exit Function
                     End If
                 Else
                     If InStr(1, SetStartPage, "PAGE_CAPTION", vbBinaryCompare) <> 0 Then
                         strStartPage = CStr(StartPage)
-                        SendMessage(hwnd, 12, 0, strStartPage)
-                        PostMessage(hwnd, 256, 13, 0)
-                        i = WaitForSingleObject(hwnd, -1)
+                        SiYXnRTST(hwnd, 12, 0, strStartPage)
+                        COS6qTIWnL(hwnd, 256, 13, 0)
+                        i = YXM6MPN1Xh(hwnd, -1)
                         Exit Function
                     End If
                 End If
             End If
             childCount = 0
-            hwndChild = GetWindow(hwnd, 5)
+            hwndChild = fN969p5AKi(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ' Children are stored from index 1, and index 0 is never used. The loop below runs
                 ' 1 To childCount, so it walks the siblings in the order they were found.
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = GetWindow(hwndChild, 2)
+                hwndChild = fN969p5AKi(hwndChild, 2)
             Loop
             Dim strPageCaption As String
             ' Below 8, the walk stops at the first child that returns a non-blank string. From 8
@@ -264,7 +264,7 @@ Namespace GardeVel
             Dim hwndChild As IntPtr
 
             szClsName = Space(255)
-            nameLen = GetClassName(hwnd, szClsName, nameLen)
+            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
             SetStartPageAtDot = MyGetWindowText(hwnd)
@@ -297,20 +297,20 @@ Namespace GardeVel
                 ' "Page 3 of 10".
                 If Strings.Right(SetStartPageAtDot, 1) = "." Then  'a problem in Acrobat 7 (heading with a "dot", 20080508)
                     Dim strStartPage As String = CStr(StartPage)
-                    SendMessage(hwnd, 12, 0, strStartPage)
-                    PostMessage(hwnd, 256, 13, 0)
-                    i = WaitForSingleObject(hwnd, -1)
+                    SiYXnRTST(hwnd, 12, 0, strStartPage)
+                    COS6qTIWnL(hwnd, 256, 13, 0)
+                    i = YXM6MPN1Xh(hwnd, -1)
                     Exit Function
                 End If
             End If
 
             childCount = 0
-            hwndChild = GetWindow(hwnd, 5)
+            hwndChild = fN969p5AKi(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = GetWindow(hwndChild, 2)
+                hwndChild = fN969p5AKi(hwndChild, 2)
             Loop
             For i = 1 To childCount
                 strPageCaption = SetStartPageAtDot(aryhwnds(i), StartPage)
@@ -330,7 +330,7 @@ Namespace GardeVel
             Dim aryhwnds() As IntPtr
 
             szClsName = Space(255)
-            nameLen = GetClassName(hwnd, szClsName, nameLen)
+            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
             EnableStatusWindows = MyGetWindowText(hwnd)
@@ -369,25 +369,25 @@ Namespace GardeVel
                 ' e.g. the second trackbar after a reset.
                 k += 1
                 If k <> 2 Then
-                    i = EnableWindow(hwnd, StartPage)
+                    i = YnH6SF46SB(hwnd, StartPage)
                 End If
             ElseIf szClsName = "msctls_statusbar32" Then
-                i = EnableWindow(hwnd, StartPage)
+                i = YnH6SF46SB(hwnd, StartPage)
             ElseIf szClsName = "AVL_AVRenderView" Then 'for adobe acrobat 5.0
                 ' Only these three exact strings act; any other text, even with different spacing,
                 ' falls through.
                 If EnableStatusWindows = "There is no previous page" Or EnableStatusWindows = "Next page: (1 of 2)" Or EnableStatusWindows = "Next View" Then
-                    i = EnableWindow(hwnd, StartPage)
+                    i = YnH6SF46SB(hwnd, StartPage)
                 End If
             End If
 
             childCount = 0
-            hwndChild = GetWindow(hwnd, 5)
+            hwndChild = fN969p5AKi(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = GetWindow(hwndChild, 2)
+                hwndChild = fN969p5AKi(hwndChild, 2)
             Loop
             Dim strPageCaption As String
             For i = 1 To childCount
@@ -407,35 +407,35 @@ Namespace GardeVel
             Dim aryhwnds() As IntPtr
 
             szClsName = Space(255)
-            nameLen = GetClassName(hwnd, szClsName, nameLen)
+            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
             EnablePageWindows = MyGetWindowText(hwnd)
             Dim i As Integer
             ' Trackbars are acted on before any early exit, so they are handled even when their
             ' text would otherwise stop the walk.
             If szClsName = "msctls_trackbar32" Then
-                i = EnableWindow(hwnd, StartPage)
+                i = YnH6SF46SB(hwnd, StartPage)
             ElseIf iReaderVersion < 8 Then
                 If szClsName = "msctls_statusbar32" And EnablePageWindows = "Page Freeze" Then
-                    i = EnableWindow(hwnd, StartPage)
+                    i = YnH6SF46SB(hwnd, StartPage)
                 End If
                 If szClsName = "AVL_AVRenderView" And EnablePageWindows = "PAGE_CAPTION" Then
                     ' The mapping is inverted: True passes 0, False passes 1.
                     If enableNextPage Then
-                        i = EnableWindow(hwnd, 0)
+                        i = YnH6SF46SB(hwnd, 0)
                     Else
-                        i = EnableWindow(hwnd, 1)
+                        i = YnH6SF46SB(hwnd, 1)
                     End If
                 End If
             Else
                 If szClsName = "msctls_statusbar32" And EnablePageWindows = "Page Freeze" Then
-                    i = EnableWindow(hwnd, StartPage)
+                    i = YnH6SF46SB(hwnd, StartPage)
                 End If
                 If szClsName = "AVL_AVRenderView" And EnablePageWindows = "PAGE_CAPTION" Then
                     If enableNextPage Then
-                        i = EnableWindow(hwnd, 0)
+                        i = YnH6SF46SB(hwnd, 0)
                     Else
-                        i = EnableWindow(hwnd, 1)
+                        i = YnH6SF46SB(hwnd, 1)
                     End If
                 End If
             End If
@@ -461,12 +461,12 @@ Namespace GardeVel
             End If
 
             childCount = 0
-            hwndChild = GetWindow(hwnd, 5)
+            hwndChild = fN969p5AKi(hwnd, 5)
             Do While hwndChild.ToInt32 <> 0
                 childCount = childCount + 1
                 ReDim Preserve aryhwnds(childCount)
                 aryhwnds(childCount) = hwndChild
-                hwndChild = GetWindow(hwndChild, 2)
+                hwndChild = fN969p5AKi(hwndChild, 2)
             Loop
             Dim strPageCaption As String
             For i = 1 To childCount

@@ -26,7 +26,7 @@ Namespace GardeVel
       length = 256
       className = Space(255)
       ' The returned length trims the padded buffer. A zero length leaves className empty.
-      length = GetClassName(hWnd, className, length)
+      length = wXn66CoQ2b(hWnd, className, length)
       className = Strings.Left(className, length)
 
       ' The window's own text goes into the return value first because the tests below compare
@@ -50,25 +50,25 @@ Namespace GardeVel
       ' Values below 8 use the first pair of class and text tests, and 8 or above use the second.
       If iReaderVersion < 8 Then
         If className = StringData.StringTable.GetString(6174) And HideToolbarWindows = StringData.StringTable.GetString(6198) Then
-          PostMessage(hWnd, 16, 0, 0)
+          COS6qTIWnL(hWnd, 16, 0, 0)
         End If
         If className = StringData.StringTable.GetString(6220) And HideToolbarWindows = StringData.StringTable.GetString(6244) Then
           ' When disable is True, 0 is passed; when it is False, 1 is passed.
           If disable Then
-            i = EnableWindow(hWnd, 0)
+            i = YnH6SF46SB(hWnd, 0)
           Else
-            i = EnableWindow(hWnd, 1)
+            i = YnH6SF46SB(hWnd, 1)
           End If
         End If
       Else
         If className = StringData.StringTable.GetString(6276) And HideToolbarWindows = StringData.StringTable.GetString(6300) Then
-          PostMessage(hWnd, 16, 0, 0)
+          COS6qTIWnL(hWnd, 16, 0, 0)
         End If
         If className = StringData.StringTable.GetString(6332) And HideToolbarWindows = StringData.StringTable.GetString(6356) Then
           If disable Then
-            i = EnableWindow(hWnd, 0)
+            i = YnH6SF46SB(hWnd, 0)
           Else
-            i = EnableWindow(hWnd, 1)
+            i = YnH6SF46SB(hWnd, 1)
           End If
         End If
       End If
@@ -77,12 +77,12 @@ Namespace GardeVel
       ' children, the array stays Nothing, the loop below does not run, and an empty string is
       ' returned.
       count = 0
-      child = GetWindow(hWnd, 5)
+      child = fN969p5AKi(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = GetWindow(child, 2)
+        child = fN969p5AKi(child, 2)
       End While
 
       For i = 1 To count
@@ -108,19 +108,19 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = GetClassName(hWnd, className, length)
+      length = wXn66CoQ2b(hWnd, className, length)
       className = Strings.Left(className, length)
 
       SetWindowEnabled = MyGetWindowText(hWnd)
 
       If className = StringData.StringTable.GetString(6388) AndAlso SetWindowEnabled = StringData.StringTable.GetString(6412) Then
-        i = EnableWindow(hWnd, enabled)
+        i = YnH6SF46SB(hWnd, enabled)
         Exit Function
       End If
 
       If className = StringData.StringTable.GetString(6446) Then
         If SetWindowEnabled = StringData.StringTable.GetString(6470) Then
-          i = EnableWindow(hWnd, enabled)
+          i = YnH6SF46SB(hWnd, enabled)
         End If
         ' When iReaderVersion is above 8, neither stop applies, so the walk continues into this
         ' window's children.
@@ -136,12 +136,12 @@ Namespace GardeVel
       ' childCaption is never assigned.
       Dim count As Short = 0
 
-      child = GetWindow(hWnd, 5)
+      child = fN969p5AKi(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = GetWindow(child, 2)
+        child = fN969p5AKi(child, 2)
       End While
 
       For i = 1 To count
@@ -167,7 +167,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = GetClassName(hWnd, className, length)
+      length = wXn66CoQ2b(hWnd, className, length)
       className = Strings.Left(className, length)
 
       VBEnableToolbar = MyGetWindowText(hWnd)
@@ -178,18 +178,18 @@ Namespace GardeVel
       End If
 
       If className = StringData.StringTable.GetString(6596) AndAlso VBEnableToolbar = caption Then
-        i = EnableWindow(hWnd, enabled)
+        i = YnH6SF46SB(hWnd, enabled)
         Exit Function
       End If
 
       Dim count As Short = 0
 
-      child = GetWindow(hWnd, 5)
+      child = fN969p5AKi(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = GetWindow(child, 2)
+        child = fN969p5AKi(child, 2)
       End While
 
       For i = 1 To count
@@ -212,14 +212,14 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = GetClassName(hWnd, className, length)
+      length = wXn66CoQ2b(hWnd, className, length)
       className = Strings.Left(className, length)
 
       CloseWindowByCaption = MyGetWindowText(hWnd)
 
       ' The whole window text must equal caption. A matching window is not searched further.
       If className = StringData.StringTable.GetString(6622) AndAlso CloseWindowByCaption = caption Then
-        PostMessage(hWnd, 16, 0, 0)
+        COS6qTIWnL(hWnd, 16, 0, 0)
         Exit Function
       End If
 
@@ -228,12 +228,12 @@ Namespace GardeVel
 
       Dim count As Short = 0
 
-      child = GetWindow(hWnd, 5)
+      child = fN969p5AKi(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = GetWindow(child, 2)
+        child = fN969p5AKi(child, 2)
       End While
 
       Dim childCaption As String
@@ -261,7 +261,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = GetClassName(hWnd, className, length)
+      length = wXn66CoQ2b(hWnd, className, length)
       className = Strings.Left(className, length)
 
       ArrangeViewerWindows = MyGetWindowText(hWnd)
@@ -290,24 +290,24 @@ Namespace GardeVel
         If iReaderVersion = 7 Then
           If done = False Then
             If ArrangeViewerWindows = StringData.StringTable.GetString(6838) Then
-              GetWindowRect(hWnd, rect)
+              Vr1paFXso(hWnd, rect)
               n = rect.Bottom - rect.TOP
               ' The message and the wait run only when the difference is non-zero. The wait result
               ' is not checked.
               If n <> 0 Then
-                PostMessage(hWnd, 256, 119, 0)
-                waitResult = WaitForSingleObject(hWnd, -1)
+                COS6qTIWnL(hWnd, 256, 119, 0)
+                waitResult = YXM6MPN1Xh(hWnd, -1)
                 done = True
               End If
             End If
           End If
         Else
           If ArrangeViewerWindows = StringData.StringTable.GetString(6868) Or ArrangeViewerWindows = StringData.StringTable.GetString(6900) Then
-            GetWindowRect(hWnd, rect)
+            Vr1paFXso(hWnd, rect)
             n = rect.Bottom - rect.TOP
             If n <> 0 Then
-              PostMessage(hWnd, 256, 119, 0)
-              waitResult = WaitForSingleObject(hWnd, -1)
+              COS6qTIWnL(hWnd, 256, 119, 0)
+              waitResult = YXM6MPN1Xh(hWnd, -1)
             End If
           End If
         End If
@@ -321,26 +321,26 @@ Namespace GardeVel
         End If
 
         If ArrangeViewerWindows = StringData.StringTable.GetString(6992) Or ArrangeViewerWindows = StringData.StringTable.GetString(7024) Or ArrangeViewerWindows = StringData.StringTable.GetString(7060) Then
-          PostMessage(hWnd, 16, 0, 0)
+          COS6qTIWnL(hWnd, 16, 0, 0)
         ElseIf iReaderVersion = 7 AndAlso ArrangeViewerWindows = StringData.StringTable.GetString(7098) Then
-          GetWindowRect(hWnd, rect)
+          Vr1paFXso(hWnd, rect)
           n = rect.RIGHT - rect.LEFT
           ' This 36 is the same value given to PictureBox1's height above. n is reused to hold
-          ' EnableWindow's result.
+          ' YnH6SF46SB's result.
           If n = 36 Then
-            n = EnableWindow(hWnd, 0)
+            n = YnH6SF46SB(hWnd, 0)
           End If
         End If
       End If
 
       count = 0
 
-      child = GetWindow(hWnd, 5)
+      child = fN969p5AKi(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = GetWindow(child, 2)
+        child = fN969p5AKi(child, 2)
       End While
 
       Dim childCaption As String
@@ -368,7 +368,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = GetClassName(hWnd, className, length)
+      length = wXn66CoQ2b(hWnd, className, length)
       className = Strings.Left(className, length)
 
       SendViewKeys = MyGetWindowText(hWnd)
@@ -433,12 +433,12 @@ Namespace GardeVel
 
       count = 0
 
-      child = GetWindow(hWnd, 5)
+      child = fN969p5AKi(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = GetWindow(child, 2)
+        child = fN969p5AKi(child, 2)
       End While
 
       For i = 1 To count
@@ -465,7 +465,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = GetClassName(hWnd, className, length)
+      length = wXn66CoQ2b(hWnd, className, length)
       className = Strings.Left(className, length)
 
       ReadPageCount = MyGetWindowText(hWnd)
@@ -482,7 +482,7 @@ Namespace GardeVel
 
       If className = StringData.StringTable.GetString(7574) OrElse className = StringData.StringTable.GetString(7586) Then
         If iReaderVersion > 7 Then
-          GetWindowRect(hWnd, rect)
+          Vr1paFXso(hWnd, rect)
           n = rect.RIGHT - rect.LEFT
           ' The text is taken as the count only if the difference is 26 to 40 inclusive. For
           ' example, 30 qualifies and 41 does not.
@@ -505,12 +505,12 @@ Namespace GardeVel
 
       count = 0
 
-      child = GetWindow(hWnd, 5)
+      child = fN969p5AKi(hWnd, 5)
       While child.ToInt32 <> 0
         count += 1
         ReDim Preserve children(count)
         children(count) = child
-        child = GetWindow(child, 2)
+        child = fN969p5AKi(child, 2)
       End While
 
       For n = 1 To count
