@@ -4,6 +4,7 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Runtime.InteropServices;
+using System.Text;
 using System.Windows.Forms;
 using demo;
 using GardeVel;
@@ -85,6 +86,26 @@ static class Reader
 	[DllImport("libwinapi.so")]
 	static extern int IsWindowEnabled(IntPtr hwnd);
 
+	[DllImport("libwinapi.so")]
+	static extern int GetClassNameA(IntPtr hwnd, StringBuilder text, int max);
+
+	[DllImport("libwinapi.so")]
+	static extern int GetWindowText(IntPtr hwnd, StringBuilder text, int max);
+
 	// The reader's trackbar, the first of its windows under the control.
 	public static bool TrackbarEnabled(Control view) => IsWindowEnabled(GetWindow(view.Handle, 5)) != 0;
+
+	// The text of the reader's zoom box, found among its windows under the control by its class.
+	public static string ZoomText(Control view)
+	{
+		var text = new StringBuilder(256);
+		for (var box = GetWindow(view.Handle, 5); box != IntPtr.Zero; box = GetWindow(box, 2)) {
+			GetClassNameA(box, text, 256);
+			if (text.ToString() == "PAGE_CLASS") {
+				GetWindowText(box, text, 256);
+				return text.ToString();
+			}
+		}
+		return null;
+	}
 }

@@ -73,6 +73,7 @@ public class Form1Tests
 			Assert.Single(demo.Click("Button6", "2"));
 			Assert.Equal(2, demo.View.Page);
 			Assert.Single(demo.Click("Button5", "150"));
+			Assert.Equal("150%.", Reader.ZoomText(demo.View));
 			Assert.Equal(2, demo.View.Page);
 		}
 	}

@@ -46,6 +46,14 @@ Friend Module Reader
     End Function
 
     <DllImport("libwinapi.so")>
+    Private Function GetClassNameA(ByVal hwnd As IntPtr, ByVal text As Text.StringBuilder, ByVal max As Integer) As Integer
+    End Function
+
+    <DllImport("libwinapi.so")>
+    Private Function GetWindowText(ByVal hwnd As IntPtr, ByVal text As Text.StringBuilder, ByVal max As Integer) As Integer
+    End Function
+
+    <DllImport("libwinapi.so")>
     Private Function FindWindow(ByVal cls As String, ByVal name As String) As IntPtr
     End Function
 
@@ -54,6 +62,23 @@ Friend Module Reader
     ''' </summary>
     Public Function TrackbarEnabled(ByVal view As PDFView) As Boolean
         Return IsWindowEnabled(GetWindow(view.Handle, 5)) <> 0
+    End Function
+
+    ''' <summary>
+    ''' The text of the reader's zoom box, found among its windows under the control by its class.
+    ''' </summary>
+    Public Function ZoomText(ByVal view As PDFView) As String
+        Dim text As New Text.StringBuilder(256)
+        Dim box = GetWindow(view.Handle, 5)
+        Do While box <> IntPtr.Zero
+            GetClassNameA(box, text, 256)
+            If text.ToString() = "PAGE_CLASS" Then
+                GetWindowText(box, text, 256)
+                Return text.ToString()
+            End If
+            box = GetWindow(box, 2)
+        Loop
+        Return Nothing
     End Function
 
     Public Function DialogOpen(ByVal caption As String) As Boolean

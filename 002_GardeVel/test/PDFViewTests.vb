@@ -67,10 +67,11 @@ Public Class PDFViewTests
     End Sub
 
     <Fact>
-    Public Sub OpenPDFGoesToThePageAsked()
+    Public Sub OpenPDFGoesToThePageAndZoomAsked()
         Using host As New Host
-            Assert.True(host.View.OpenPDF(Host.Sample, 2, 100S))
+            Assert.True(host.View.OpenPDF(Host.Sample, 2, 125S))
             Assert.Equal(2, host.View.Page)
+            Assert.Equal("125%.", ZoomText(host.View))
         End Using
     End Sub
 
@@ -79,6 +80,7 @@ Public Class PDFViewTests
         Using host As New Host
             host.View.OpenPDF(Host.Sample, 2)
             host.View.SetZoomPct(150)
+            Assert.Equal("150%.", ZoomText(host.View))
             host.View.Zoom(PDFView.ZoomType.FIT_WIDTH)
             Assert.Equal(0S, host.View.ZoomPct)
             Assert.Equal(2, host.View.Page)

@@ -5,7 +5,8 @@
  *
  * While the browser stand-in (mono-webkit) shows a document, the reader's windows stand under any
  * window this file does not know: the boxes that show the current page, 60 pixels wide, that the
- * control types a page into (AVL_AVPageView) and reads the page from (MsoCommandBar), and a
+ * control types a page into (AVL_AVPageView) and reads the page from (MsoCommandBar), the zoom
+ * box (PAGE_CLASS) that shows the zoom as "100%." and takes a percentage typed in, and a
  * trackbar the page view walkers enable and disable. Its dialogs stand open, top-level, until
  * closed. Each change is written to standard error as one "reader: ..." line.
  */
@@ -37,6 +38,7 @@ static Wnd wnds[] = {
     {"msctls_trackbar32", "", 0, 120, 1, 0},
     {"AVL_AVPageView", "", 0, 60, 1, 0},
     {"MsoCommandBar", "", 0, 60, 1, 0},
+    {"PAGE_CLASS", "", 0, 80, 1, 0},
     {"#32770", "Print", 1, 400, 1, 0},
     {"#32770", "Save a Copy", 1, 500, 1, 0},
     {"#32770", "Save As", 1, 500, 1, 0},
@@ -59,6 +61,13 @@ static void show_page(int page)
             snprintf(wnds[i].text, sizeof wnds[i].text, "%d", page);
 }
 
+static void show_zoom(int zoom)
+{
+    for (int i = 0; i < COUNT; i++)
+        if (strcmp(wnds[i].cls, "PAGE_CLASS") == 0)
+            snprintf(wnds[i].text, sizeof wnds[i].text, "%d%%.", zoom);
+}
+
 /* Called by the browser stand-in: a document loaded (its address), or none (NULL). */
 void ReaderLoad(const char *url)
 {
@@ -71,6 +80,7 @@ void ReaderLoad(const char *url)
         return;
     }
     show_page(1);
+    show_zoom(100);
     fprintf(stderr, "reader: open %s\nreader: page 1\n", url);
 }
 
@@ -165,6 +175,13 @@ int PostMessageA(long hwnd, int msg, int wparam, int lparam)
         if (page > 0) {
             show_page(page);
             fprintf(stderr, "reader: page %d\n", page);
+        }
+    }
+    if (msg == WM_KEYDOWN && wparam == VK_RETURN && strcmp(w->cls, "PAGE_CLASS") == 0) {
+        int zoom = atoi(w->text);
+        if (zoom > 0) {
+            show_zoom(zoom);
+            fprintf(stderr, "reader: zoom %d%%\n", zoom);
         }
     }
     return 1;
