@@ -529,7 +529,7 @@ Partial Public Class PDFView
     ''' <summary>
     ''' Walks the window tree depth first from hWndParent and returns the first non-empty result.
     ''' Setting ScanState.Completed is what ends the wait loops in SetZoomPct, SetPageNo and
-    ''' DisableToolbar.
+    ''' DisableToolbar, unless modGlobals' wait runs out first.
     ''' </summary>
     Private Function GetStatus(ByRef hWndParent As IntPtr) As String
         On Error Resume Next
