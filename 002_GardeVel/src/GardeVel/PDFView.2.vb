@@ -443,13 +443,13 @@ Partial Public Class PDFView
         Dim BinW As BinaryWriter
 
         m_TempOpenFile = m_TempFolder & RandomFileName() & StringData.StringTable.GetString(2904)
-        FileStream = File.Create(m_TempOpenFile)
-        BinR = New BinaryReader(SourceStream)
-        BinW = New BinaryWriter(FileStream)
-
         If File.Exists(m_TempOpenFile) Then
             File.Delete(m_TempOpenFile)
         End If
+
+        FileStream = File.Create(m_TempOpenFile)
+        BinR = New BinaryReader(SourceStream)
+        BinW = New BinaryWriter(FileStream)
 
         ' The stream is read from its current position, and its length must fit in an Integer.
         ' Closing the reader also closes the caller's stream.
