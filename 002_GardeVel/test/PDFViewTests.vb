@@ -161,7 +161,6 @@ Public Class PDFViewTests
     <Fact>
     Public Sub SaveCopyCopiesTheDocument()
         Using host As New Host
-            ' SaveCopy lowercases the document's path, so the document stands at a lowercase path.
             Dim document = Path.Combine(Path.GetTempPath(), "pdfview-document.pdf")
             File.Copy(Host.Sample, document, True)
             host.View.OpenPDF(document)
@@ -170,6 +169,30 @@ Public Class PDFViewTests
             Assert.True(host.View.SaveCopy(copy))
             Assert.Equal(File.ReadAllBytes(Host.Sample), File.ReadAllBytes(copy))
             host.View.SaveAsDialog()
+
+            ' From a web address, whose path keeps its capitals.
+            Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            free.Start()
+            Dim address = "http://127.0.0.1:" & CType(free.LocalEndpoint, Net.IPEndPoint).Port & "/"
+            free.Stop()
+            Using server As New Net.HttpListener
+                server.Prefixes.Add(address)
+                server.Start()
+                Threading.Tasks.Task.Run(
+                    Sub()
+                        Dim context = server.GetContext()
+                        If context.Request.Url.AbsolutePath = "/Sample.pdf" Then
+                            Dim bytes = File.ReadAllBytes(Host.Sample)
+                            context.Response.OutputStream.Write(bytes, 0, bytes.Length)
+                        Else
+                            context.Response.StatusCode = 404
+                        End If
+                        context.Response.Close()
+                    End Sub)
+                File.Delete(copy)
+                Assert.True(host.View.SaveCopy(copy, address & "Sample.pdf"))
+                Assert.Equal(File.ReadAllBytes(Host.Sample), File.ReadAllBytes(copy))
+            End Using
         End Using
     End Sub
 

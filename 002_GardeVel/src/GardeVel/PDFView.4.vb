@@ -586,15 +586,15 @@ Partial Public Class PDFView
         ' non-empty and exists on disk; else m_TempOpenFile.
         If Trim(strSourcePDF) = "" Then
             If Len(m_Path) AndAlso File.Exists(m_Path) Then
-                strLocalFile = LCase(m_Path)
+                strLocalFile = m_Path
             Else
-                strLocalFile = LCase(m_TempOpenFile)
+                strLocalFile = m_TempOpenFile
             End If
         Else
-            strLocalFile = LCase(Trim(strSourcePDF))
+            strLocalFile = Trim(strSourcePDF)
         End If
 
-        If Strings.Left(strLocalFile, 4) = "http" OrElse Strings.Left(strLocalFile, 4) = "ftp:" Then
+        If LCase(Strings.Left(strLocalFile, 4)) = "http" OrElse LCase(Strings.Left(strLocalFile, 4)) = "ftp:" Then
             ' result is not read. Failure is detected through Err.Number and the PDF check below.
             result = Download(strLocalFile, strFile)
         Else
