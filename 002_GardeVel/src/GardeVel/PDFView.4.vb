@@ -554,6 +554,7 @@ Partial Public Class PDFView
             m_InitialToolbarClosed = True
             isNetVer = True
         Else
+            done = False
             Dim lngResult As Integer = CInt(ArrangeViewerWindows(Me.Handle))
             ' When maximized, the same resize step is applied to the height instead.
             If _is_maximized Then

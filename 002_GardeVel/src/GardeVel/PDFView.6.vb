@@ -8,6 +8,11 @@ Namespace GardeVel
     ''' </summary>
     Private LWr6YrfLFF As Integer
     Private GZTqR0NupA As Boolean
+    ''' <summary>
+    ''' Set once ArrangeViewerWindows has laid the toolbar strip or sent its key in mode 7; cleared
+    ''' by CloseToolbar before each walk, so the key goes once a walk.
+    ''' </summary>
+    Private done As Boolean
 
     Private Function HideToolbarWindows(ByRef hWnd As IntPtr, ByVal disable As Boolean) As String
       Dim className As String
@@ -256,7 +261,6 @@ Namespace GardeVel
 
       On Error Resume Next
 
-      Dim done As Boolean
       Dim rect As RECT
 
       length = 256
