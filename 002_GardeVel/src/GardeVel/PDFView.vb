@@ -154,7 +154,7 @@ Partial Public Class PDFView
 
         If disposing Then
 
-            If Not WebBrowser1.IsDisposed Then
+            If WebBrowser1 IsNot Nothing AndAlso Not WebBrowser1.IsDisposed Then
                 'handle special case where IE is opening modal pws dialog
                 If WebBrowser1.Url IsNot Nothing Then
                     If WebBrowser1.Url.ToString <> "about:blank" Then
