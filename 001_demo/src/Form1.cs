@@ -1034,7 +1034,8 @@ namespace demo
 			iTextSharp.text.pdf.AcroFields pdfFormFields;
 			iTextSharp.text.pdf.PdfReader reader;
 			reader = new iTextSharp.text.pdf.PdfReader(pdfTemplate);
-			PdfStamper stamper = new PdfStamper(reader, new System.IO.FileStream(NewFile, System.IO.FileMode.Create));
+			System.IO.FileStream fs = new System.IO.FileStream(NewFile, System.IO.FileMode.Create);
+			PdfStamper stamper = new PdfStamper(reader, fs);
 			pdfFormFields = stamper.AcroFields;
 			// Set the name for the text box  Note that this is not the variable name
 			pdfFormFields.SetField("f1-1", "John Doe");
@@ -1073,6 +1074,7 @@ namespace demo
 			pdfFormFields.SetField("c1-5", "Yes");
 			stamper.FormFlattening = false;
 			stamper.Close();
+			fs.Close();
 		}
 		
 		//ADD WATERMARK
@@ -1113,6 +1115,8 @@ namespace demo
 			stamper.Close();
 			// The iTextSharp port's PdfStamper leaves the output stream open.
 			outputStream.Close();
+			fileStream.Close();
+			logoStream.Close();
 			
 			Interaction.MsgBox("Watermark image added to pages 1 and 2", MsgBoxStyle.OkOnly);
 			
@@ -1165,6 +1169,7 @@ namespace demo
 			
 			stamper.Close();
 			outputStream.Close();
+			fileStream.Close();
 			
 			Interaction.MsgBox("Text added to pages 1 and 2", MsgBoxStyle.OkOnly);
 			
@@ -1241,6 +1246,7 @@ namespace demo
 				fileSpec = PdfFileSpecification.FileEmbedded(writer, files[0], files[0], null);
 				stamper.AddFileAttachment(files[0], fileSpec);
 				stamper.Close();
+				fs.Close();
 				Interaction.MsgBox("File WATER1.JPG attached to PDF", MsgBoxStyle.OkOnly);
 				PdfView1.OpenPDF(strFilePath + @"\attach.pdf");
 				Text = "PDF Viewer .NET Demo  - " + PdfView1.Path;
@@ -1354,7 +1360,8 @@ namespace demo
 			{
 				reader = new PdfReader(sourcePdf);
 				doc = new iTextSharp.text.Document(reader.GetPageSizeWithRotation(1));
-				copy = new PdfCopy(doc, new System.IO.FileStream(outPdf, System.IO.FileMode.Create));
+				System.IO.FileStream fs = new System.IO.FileStream(outPdf, System.IO.FileMode.Create);
+				copy = new PdfCopy(doc, fs);
 				
 				doc.Open();
 				foreach (var loopTo_nextPageNumberToExtract in pageNumbersToExtract)
@@ -1366,6 +1373,7 @@ namespace demo
 				
 				doc.Close();
 				reader.Close();
+				fs.Close();
 			}
 			catch (Exception ex)
 			{

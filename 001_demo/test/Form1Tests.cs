@@ -109,6 +109,7 @@ public class Form1Tests
 			Assert.Contains("VALUE: Mayberry, North Carolina  12345", list);
 			Assert.Equal(5, list.Split('\n').Count(line => line.StartsWith("Field: c1-") && line.Contains("VALUE: Yes")));
 			Assert.Equal(demo.Sample("fw9filled.pdf"), demo.View.Path);
+			Assert.Equal(list, demo.Click("Button13").Single());
 		}
 	}
 
@@ -161,6 +162,7 @@ public class Form1Tests
 			var names = reader.Catalog.GetAsDict(PdfName.Names).GetAsDict(PdfName.Embeddedfiles);
 			Assert.NotNull(names);
 			Assert.Equal(demo.Sample("attach.pdf"), demo.View.Path);
+			Assert.Equal(new[] { "File WATER1.JPG attached to PDF" }, demo.Click("Button17"));
 		}
 	}
 
@@ -195,6 +197,7 @@ public class Form1Tests
 	public void ExtractPdfPageCopiesThePagesAsked()
 	{
 		using (var demo = new Demo()) {
+			Form1.ExtractPdfPage(demo.Sample("pdfvnet.pdf"), new[] { 2 }, demo.Sample("page2.pdf"));
 			Form1.ExtractPdfPage(demo.Sample("pdfvnet.pdf"), new[] { 2 }, demo.Sample("page2.pdf"));
 			var reader = new PdfReader(demo.Sample("page2.pdf"));
 			Assert.Equal(1, reader.NumberOfPages);
