@@ -80,7 +80,7 @@ Partial Public Class PDFView
     ''' </summary>
     Private m_TempFolder As String = System.IO.Path.GetTempPath()
     ''' <summary>
-    ''' The Close (m_XReserve) and Disable (m_XReserve2) flags of the toolbars that PDFView.3
+    ''' The Close (m_XReserve) and Disable (m_XReserve2) flags of the toolbars that PDFView.Toolbars
     ''' drives, which GoHome reapplies.
     ''' </summary>
     Private m_FileReserve As Boolean

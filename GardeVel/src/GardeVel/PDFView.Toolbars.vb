@@ -387,7 +387,7 @@ Partial Public Class PDFView
 
     ''' <summary>
     ''' Waits, pumping messages, until GetStatus finds the reader ready: the loop that the
-    ''' PDFView.4 methods hold inline.
+    ''' PDFView.ToolbarsAndTabs methods hold inline.
     ''' </summary>
     Private Sub WaitforResponse()
         Dim strStatus As String
