@@ -12,15 +12,15 @@ Partial Public Class PDFView
 
         ' The browser stays hidden, with the blocker over the same rectangle, until the toolbar
         ' and tab settings have been reapplied.
-        WebBrowser1.Visible = False
+        PdfBrowser().Visible = False
         Me.BackColor = Color.FromName(StringData.StringTable.GetString(2724))
 
         If m_BlockMouse Then
-            PictureBox2.Top = WebBrowser1.Top
-            PictureBox2.Left = WebBrowser1.Left
-            PictureBox2.Height = WebBrowser1.Height
-            PictureBox2.Width = WebBrowser1.Width
-            PictureBox2.Visible = True
+            MouseBlocker().Top = PdfBrowser().Top
+            MouseBlocker().Left = PdfBrowser().Left
+            MouseBlocker().Height = PdfBrowser().Height
+            MouseBlocker().Width = PdfBrowser().Width
+            MouseBlocker().Visible = True
         End If
 
         If Trim(m_WatchText) <> "" Then
@@ -33,12 +33,12 @@ Partial Public Class PDFView
         ' A document opened from a stream only exists as the temp copy, so that copy is preferred
         ' over m_Path while it is still on disk.
         If (Len(m_TempOpenFile) <> 0) AndAlso (File.Exists(m_TempOpenFile)) Then
-            WebBrowser1.Navigate(m_TempOpenFile)
+            PdfBrowser.Navigate(m_TempOpenFile)
         Else
-            WebBrowser1.Navigate(m_Path)
+            PdfBrowser.Navigate(m_Path)
         End If
 
-        Do While WebBrowser1.IsBusy
+        Do While PdfBrowser().IsBusy
             Application.DoEvents()
         Loop
 
@@ -153,47 +153,47 @@ Partial Public Class PDFView
             End If
         End If
 
-        PictureBox2.Visible = False
-        WebBrowser1.Visible = True
+        MouseBlocker().Visible = False
+        PdfBrowser().Visible = True
     End Sub
 
     Public Sub GoPrevious()
         On Error Resume Next
 
         ' Errors are ignored, so calling this with no history does nothing.
-        WebBrowser1.GoBack()
+        PdfBrowser().GoBack()
     End Sub
 
     Public Sub GoNext()
         On Error Resume Next
 
-        WebBrowser1.GoForward()
+        PdfBrowser().GoForward()
     End Sub
 
     Public Overrides Sub Refresh()
         On Error Resume Next
 
         MyBase.Refresh()
-        WebBrowser1.Refresh()
+        PdfBrowser().Refresh()
     End Sub
 
     Public Sub UnloadPDF()
         On Error Resume Next
 
-        WebBrowser1.Visible = False
+        PdfBrowser().Visible = False
 
         If m_BlockMouse Then
-            PictureBox2.Top = WebBrowser1.Top
-            PictureBox2.Left = WebBrowser1.Left
-            PictureBox2.Height = WebBrowser1.Height
-            PictureBox2.Width = WebBrowser1.Width
-            PictureBox2.Visible = True
+            MouseBlocker().Top = PdfBrowser().Top
+            MouseBlocker().Left = PdfBrowser().Left
+            MouseBlocker().Height = PdfBrowser().Height
+            MouseBlocker().Width = PdfBrowser().Width
+            MouseBlocker().Visible = True
         End If
 
         ' Navigating to an empty string releases the document, so the temp file can be deleted
         ' after the wait below.
-        WebBrowser1.Navigate("")
-        Do While WebBrowser1.IsBusy
+        PdfBrowser.Navigate("")
+        Do While PdfBrowser().IsBusy
             Application.DoEvents()
         Loop
         ' Page count, last page and last zoom are reset so nothing from the unloaded document
@@ -212,7 +212,7 @@ Partial Public Class PDFView
 
     Public Sub StopOpening()
         On Error Resume Next
-        WebBrowser1.Stop()
+        PdfBrowser().Stop()
     End Sub
 
     Public Function PrintPDF() As Boolean
@@ -335,14 +335,14 @@ Partial Public Class PDFView
             End If
         End If
 
-        WebBrowser1.Visible = False
+        PdfBrowser().Visible = False
 
         If m_BlockMouse Then
-            PictureBox2.Top = WebBrowser1.Top
-            PictureBox2.Left = WebBrowser1.Left
-            PictureBox2.Height = WebBrowser1.Height
-            PictureBox2.Width = WebBrowser1.Width
-            PictureBox2.Visible = True
+            MouseBlocker().Top = PdfBrowser().Top
+            MouseBlocker().Left = PdfBrowser().Left
+            MouseBlocker().Height = PdfBrowser().Height
+            MouseBlocker().Width = PdfBrowser().Width
+            MouseBlocker().Visible = True
         End If
 
         Application.DoEvents()
@@ -355,7 +355,7 @@ Partial Public Class PDFView
             sw.Start()
         End If
 
-        WebBrowser1.Navigate(strPath)
+        PdfBrowser.Navigate(strPath)
 
         ' On Error Resume Next swallows a failed Navigate, so Err is the only sign of it.
         If Err.Number <> 0 Then
@@ -363,7 +363,7 @@ Partial Public Class PDFView
             Exit Function
         End If
 
-        Do While WebBrowser1.IsBusy
+        Do While PdfBrowser().IsBusy
             Application.DoEvents()
         Loop
 
@@ -376,9 +376,9 @@ Partial Public Class PDFView
         m_Path = strPath
         ' The browser is disabled while page, zoom and toolbar changes are sent, and enabled again
         ' only on success.
-        WebBrowser1.Enabled = False
-        WebBrowser1.Visible = True
-        PictureBox1.Visible = False
+        PdfBrowser().Enabled = False
+        PdfBrowser().Visible = True
+        Toolbar().Visible = False
 
         If intPageNumber > 0 Then SetPageNo(intPageNumber)
         If shtZoomPercentage > 0 Then SetZoomPct(shtZoomPercentage)
@@ -393,7 +393,7 @@ Partial Public Class PDFView
         m_TabClass = False
         m_InitialToolbarClosed = blnCloseToolbar
         m_InitialToolbarDisabled = blnDisableToolbar
-        PictureBox2.Visible = False
+        MouseBlocker().Visible = False
 
         ' A file opened by path replaces any earlier stream copy. The copy is deleted only after
         ' the new document has loaded.
@@ -404,7 +404,7 @@ Partial Public Class PDFView
             m_TempOpenFile = ""
         End If
 
-        WebBrowser1.Enabled = True
+        PdfBrowser().Enabled = True
         OpenPDF = True
     End Function
 
@@ -467,14 +467,14 @@ Partial Public Class PDFView
             End If
         End If
 
-        WebBrowser1.Visible = False
+        PdfBrowser().Visible = False
 
         If m_BlockMouse Then
-            PictureBox2.Top = WebBrowser1.Top
-            PictureBox2.Left = WebBrowser1.Left
-            PictureBox2.Height = WebBrowser1.Height
-            PictureBox2.Width = WebBrowser1.Width
-            PictureBox2.Visible = True
+            MouseBlocker().Top = PdfBrowser().Top
+            MouseBlocker().Left = PdfBrowser().Left
+            MouseBlocker().Height = PdfBrowser().Height
+            MouseBlocker().Width = PdfBrowser().Width
+            MouseBlocker().Visible = True
         End If
 
         Application.DoEvents()
@@ -485,14 +485,14 @@ Partial Public Class PDFView
             Domino.Start()
         End If
 
-        WebBrowser1.Navigate(m_TempOpenFile)
+        PdfBrowser.Navigate(m_TempOpenFile)
 
         If Err.Number <> 0 Then
             OpenPDF = False
             Exit Function
         End If
 
-        Do While WebBrowser1.IsBusy
+        Do While PdfBrowser().IsBusy
             Application.DoEvents()
         Loop
 
@@ -505,9 +505,9 @@ Partial Public Class PDFView
         ' m_Path holds a fixed table value instead of the temp file name. GoHome and UnloadPDF
         ' rely on m_TempOpenFile to find the real file.
         m_Path = StringData.StringTable.GetString(2940)
-        WebBrowser1.Enabled = False
-        WebBrowser1.Visible = True
-        PictureBox1.Visible = False
+        PdfBrowser().Enabled = False
+        PdfBrowser().Visible = True
+        Toolbar().Visible = False
 
         If intPageNumber > 0 Then SetPageNo(intPageNumber)
         If shtZoomPercentage > 0 Then SetZoomPct(shtZoomPercentage)
@@ -520,9 +520,9 @@ Partial Public Class PDFView
         m_TabClass = False
         m_InitialToolbarClosed = blnCloseToolbar
         m_InitialToolbarDisabled = blnDisableToolbar
-        PictureBox2.Visible = False
+        MouseBlocker().Visible = False
 
-        WebBrowser1.Enabled = True
+        PdfBrowser().Enabled = True
         OpenPDF = True
     End Function
 

@@ -425,19 +425,19 @@ Found:
     ''' Scales the viewer by the given factor; 1 leaves it at its own size.
     ''' </summary>
     Private Sub SetZoomFactor(ByVal sngFactor As Single)
-        WebBrowser1.Scale(New SizeF(sngFactor, sngFactor))
+        PdfBrowser.Scale(New SizeF(sngFactor, sngFactor))
     End Sub
 
     'Print Adobe PDF file with Dialog
     Public Sub PrintPDFWithDialog()
         On Error Resume Next
-        WebBrowser1.ShowPrintDialog()
+        PdfBrowser.ShowPrintDialog()
     End Sub
 
     'Save PDF As
     Public Sub SaveAsDialog()
         On Error Resume Next
-        WebBrowser1.ShowSaveAsDialog()
+        PdfBrowser.ShowSaveAsDialog()
     End Sub
 
 #End Region
@@ -537,7 +537,7 @@ Found:
     'Description     : COM event handler.
     'Parameters      : (ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
     '------------------------------------------------------------------------------------------------------------
-    Private Sub OnDocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
+    Private Sub OnDocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles PdfBrowser.DocumentCompleted
         RaiseEvent DocumentCompleted(sender, e)
     End Sub
 
@@ -546,7 +546,7 @@ Found:
     'Description     : COM event handler.
     'Parameters      : (ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs)
     '------------------------------------------------------------------------------------------------------------
-    Private Sub OnNavigated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles WebBrowser1.Navigated
+    Private Sub OnNavigated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles PdfBrowser.Navigated
         RaiseEvent Navigated(sender, e)
     End Sub
 
@@ -723,11 +723,11 @@ Found:
         ' The overlay is shown only when both flags are set. It covers a 36-pixel strip at the top
         ' of the viewer, matching its position and width.
         If YysqsCl9B6 AndAlso IE2qxGFKDL Then
-            PictureBox1.Top = WebBrowser1.Top
-            PictureBox1.Left = WebBrowser1.Left
-            PictureBox1.Width = WebBrowser1.Width
-            PictureBox1.Height = 36
-            PictureBox1.Visible = True
+            Toolbar.Top = PdfBrowser.Top
+            Toolbar.Left = PdfBrowser.Left
+            Toolbar.Width = PdfBrowser.Width
+            Toolbar.Height = 36
+            Toolbar.Visible = True
         End If
     End Sub
 

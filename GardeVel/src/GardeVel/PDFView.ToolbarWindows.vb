@@ -271,13 +271,13 @@ Namespace GardeVel
       ArrangeViewerWindows = MyGetWindowText(hWnd)
 
       If className = StringData.StringTable.GetString(6696) Then
-        ' PictureBox1 is laid over the top 36 pixels of WebBrowser1 with the same left edge and
+        ' Toolbar is laid over the top 36 pixels of PdfBrowser with the same left edge and
         ' width.
-        Me.PictureBox1.Top = Me.WebBrowser1.Top
-        Me.PictureBox1.Left = Me.WebBrowser1.Left
-        Me.PictureBox1.Width = Me.WebBrowser1.Width
-        Me.PictureBox1.Height = 36
-        Me.PictureBox1.Visible = True
+        Me.Toolbar.Top = Me.PdfBrowser.Top
+        Me.Toolbar.Left = Me.PdfBrowser.Left
+        Me.Toolbar.Width = Me.PdfBrowser.Width
+        Me.Toolbar.Height = 36
+        Me.Toolbar.Visible = True
         done = True
         Exit Function
       End If
@@ -329,7 +329,7 @@ Namespace GardeVel
         ElseIf iReaderVersion = 7 AndAlso ArrangeViewerWindows = StringData.StringTable.GetString(7098) Then
           Vr1paFXso(hWnd, rect)
           n = rect.RIGHT - rect.LEFT
-          ' This 36 is the same value given to PictureBox1's height above. n is reused to hold
+          ' This 36 is the same value given to Toolbar's height above. n is reused to hold
           ' YnH6SF46SB's result.
           If n = 36 Then
             n = YnH6SF46SB(hWnd, 0)
@@ -377,11 +377,11 @@ Namespace GardeVel
 
       SendViewKeys = MyGetWindowText(hWnd)
 
-      ' SendKeys goes to the window with input focus, so WebBrowser1 is focused first. In this
+      ' SendKeys goes to the window with input focus, so PdfBrowser is focused first. In this
       ' branch and the next, keys are sent on the first call and the walk never recurses.
       ' YysqsCl9B6 wins if both flags are set.
       If YysqsCl9B6 Then
-        Me.WebBrowser1.Focus()
+        Me.PdfBrowser.Focus()
         ' A mode outside 0 to 2 leaves keys as Nothing, and the concatenation then sends only the
         ' prefix.
         Select Case mode
@@ -395,7 +395,7 @@ Namespace GardeVel
       End If
 
       If GZTqR0NupA Then
-        Me.WebBrowser1.Focus()
+        Me.PdfBrowser.Focus()
         Select Case mode
           Case 0 : keys = StringData.StringTable.GetString(7152)
           Case 1 : keys = StringData.StringTable.GetString(7158)

@@ -548,9 +548,9 @@ Partial Public Class PDFView
 
             ' Widening the viewer by one pixel and restoring it resizes it twice, so it lays out
             ' again without the closed toolbars. The final width is unchanged.
-            Dim x As Integer = WebBrowser1.Width
-            WebBrowser1.Width = x + 1
-            WebBrowser1.Width = x
+            Dim x As Integer = PdfBrowser.Width
+            PdfBrowser.Width = x + 1
+            PdfBrowser.Width = x
             m_InitialToolbarClosed = True
             isNetVer = True
         Else
@@ -558,9 +558,9 @@ Partial Public Class PDFView
             Dim lngResult As Integer = CInt(ArrangeViewerWindows(Me.Handle))
             ' When maximized, the same resize step is applied to the height instead.
             If _is_maximized Then
-                Dim y As Integer = WebBrowser1.Height
-                WebBrowser1.Height = y + 1
-                WebBrowser1.Height = y
+                Dim y As Integer = PdfBrowser.Height
+                PdfBrowser.Height = y + 1
+                PdfBrowser.Height = y
             ElseIf _current_view_mode < 8 AndAlso _is_viewer_present Then
                 VScrollBar1.Visible = True
             End If

@@ -154,26 +154,26 @@ Partial Public Class PDFView
 
         If disposing Then
 
-            If WebBrowser1 IsNot Nothing AndAlso Not WebBrowser1.IsDisposed Then
+            If PdfBrowser IsNot Nothing AndAlso Not PdfBrowser.IsDisposed Then
                 'handle special case where IE is opening modal pws dialog
-                If WebBrowser1.Url IsNot Nothing Then
-                    If WebBrowser1.Url.ToString <> "about:blank" Then
+                If PdfBrowser.Url IsNot Nothing Then
+                    If PdfBrowser.Url.ToString <> "about:blank" Then
                         ' The browser is hidden before it is cleared, so the blank page is never
                         ' shown while the control closes.
-                        WebBrowser1.Visible = False
-                        WebBrowser1.Navigate("about:blank")
+                        PdfBrowser.Visible = False
+                        PdfBrowser.Navigate("about:blank")
                     End If
                 End If
                 ' The loop pumps messages so the blank navigation can finish, and it has no time
                 ' limit. The browser is disposed only after it reports it is no longer busy.
-                Do Until WebBrowser1.IsBusy = False
+                Do Until PdfBrowser.IsBusy = False
                     Application.DoEvents()
                 Loop
                 ' This asks COM to unload in-process libraries that are no longer in use, before
                 ' the browser itself is disposed.
                 CleanupUnusedObjects()
-                WebBrowser1.Dispose()
-                WebBrowser1 = Nothing
+                PdfBrowser.Dispose()
+                PdfBrowser = Nothing
             End If
 
             If Not components Is Nothing Then
@@ -195,52 +195,52 @@ Partial Public Class PDFView
 
 #Region " Windows Form Designer generated code "
 
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Toolbar As System.Windows.Forms.PictureBox
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox
-        Me.PictureBox2 = New System.Windows.Forms.PictureBox
-        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser
+        Me.Toolbar = New System.Windows.Forms.PictureBox
+        Me.MouseBlocker = New System.Windows.Forms.PictureBox
+        Me.PdfBrowser = New System.Windows.Forms.WebBrowser
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
         Me.Timer3 = New System.Windows.Forms.Timer(Me.components)
         Me.Timer4 = New System.Windows.Forms.Timer(Me.components)
         Me.VScrollBar1 = New System.Windows.Forms.VScrollBar
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.Toolbar, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.MouseBlocker, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'PictureBox1
+        'Toolbar
         '
-        Me.PictureBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.PictureBox1.BackColor = System.Drawing.SystemColors.Control
-        Me.PictureBox1.Location = New System.Drawing.Point(324, 0)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(18, 17)
-        Me.PictureBox1.TabIndex = 5
-        Me.PictureBox1.TabStop = False
-        Me.PictureBox1.Visible = False
+        Me.Toolbar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Toolbar.BackColor = System.Drawing.SystemColors.Control
+        Me.Toolbar.Location = New System.Drawing.Point(324, 0)
+        Me.Toolbar.Name = "Toolbar"
+        Me.Toolbar.Size = New System.Drawing.Size(18, 17)
+        Me.Toolbar.TabIndex = 5
+        Me.Toolbar.TabStop = False
+        Me.Toolbar.Visible = False
         '
-        'PictureBox2
+        'MouseBlocker
         '
-        Me.PictureBox2.BackColor = System.Drawing.SystemColors.Control
-        Me.PictureBox2.Location = New System.Drawing.Point(0, 0)
-        Me.PictureBox2.Name = "PictureBox2"
-        Me.PictureBox2.Size = New System.Drawing.Size(32, 24)
-        Me.PictureBox2.TabIndex = 4
-        Me.PictureBox2.TabStop = False
-        Me.PictureBox2.Visible = False
+        Me.MouseBlocker.BackColor = System.Drawing.SystemColors.Control
+        Me.MouseBlocker.Location = New System.Drawing.Point(0, 0)
+        Me.MouseBlocker.Name = "MouseBlocker"
+        Me.MouseBlocker.Size = New System.Drawing.Size(32, 24)
+        Me.MouseBlocker.TabIndex = 4
+        Me.MouseBlocker.TabStop = False
+        Me.MouseBlocker.Visible = False
         '
-        'WebBrowser1
+        'PdfBrowser
         '
-        Me.WebBrowser1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.PdfBrowser.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.WebBrowser1.Location = New System.Drawing.Point(0, 0)
-        Me.WebBrowser1.MinimumSize = New System.Drawing.Size(20, 20)
-        Me.WebBrowser1.Name = "WebBrowser1"
-        Me.WebBrowser1.Size = New System.Drawing.Size(341, 285)
-        Me.WebBrowser1.TabIndex = 3
+        Me.PdfBrowser.Location = New System.Drawing.Point(0, 0)
+        Me.PdfBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.PdfBrowser.Name = "PdfBrowser"
+        Me.PdfBrowser.Size = New System.Drawing.Size(341, 285)
+        Me.PdfBrowser.TabIndex = 3
         '
         'VScrollBar1
         '
@@ -267,15 +267,15 @@ Partial Public Class PDFView
         Me.BackColor = System.Drawing.Color.AliceBlue
         Me.BackgroundImage = My.Resources.Resources.PDFViewerNet
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.Controls.Add(Me.PictureBox1)
-        Me.Controls.Add(Me.PictureBox2)
-        Me.Controls.Add(Me.WebBrowser1)
+        Me.Controls.Add(Me.Toolbar)
+        Me.Controls.Add(Me.MouseBlocker)
+        Me.Controls.Add(Me.PdfBrowser)
         Me.Controls.Add(Me.VScrollBar1)
         Me.DoubleBuffered = True
         Me.Name = "PDFView"
         Me.Size = New System.Drawing.Size(341, 285)
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.Toolbar, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.MouseBlocker, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
@@ -283,8 +283,8 @@ Partial Public Class PDFView
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
-    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents MouseBlocker As System.Windows.Forms.PictureBox
+    Friend WithEvents PdfBrowser As System.Windows.Forms.WebBrowser
     ''' <summary>
     ''' Timer1 serves print, Timer2 save, Timer3 document properties and Timer4 save-as. The order
     ''' is not sequential, so match each Enable/Disable pair by timer, not by number.
