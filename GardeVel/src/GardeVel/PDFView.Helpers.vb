@@ -68,7 +68,7 @@ Partial Public Class PDFView
 
         strWnd = Space(255)
 
-        intLength = wXn66CoQ2b(wnd, strWnd, intLength)
+        intLength = GetClassName(wnd, strWnd, intLength)
 
         strWnd = Microsoft.VisualBasic.Left(strWnd, intLength)
         GetWindowOwner = MyGetWindowText(wnd)
@@ -125,7 +125,7 @@ Partial Public Class PDFView
 
         If strWnd = "MsoCommandBar" Then
 
-            Vr1paFXso(wnd, rctSize)
+            GetWindowRect(wnd, rctSize)
             intHeight = rctSize.RIGHT - rctSize.LEFT
 
             ' The match is exact: only a RIGHT minus LEFT of exactly 60 stores the text and stops
@@ -148,7 +148,7 @@ Partial Public Class PDFView
                 Exit Function
             ElseIf iReaderVersion = 8 Then
 
-                Vr1paFXso(wnd, rctSize)
+                GetWindowRect(wnd, rctSize)
                 intHeight = rctSize.RIGHT - rctSize.LEFT
 
                 If intHeight >= 26 And intHeight <= 40 Then
@@ -249,7 +249,7 @@ Partial Public Class PDFView
 
         strWnd = Space(255)
 
-        intLength = wXn66CoQ2b(wnd, strWnd, intLength)
+        intLength = GetClassName(wnd, strWnd, intLength)
 
         strWnd = Microsoft.VisualBasic.Left(strWnd, intLength)
         GetWindowClass = MyGetWindowText(wnd)
@@ -357,11 +357,11 @@ Partial Public Class PDFView
 
         ' The first call's result plus one sizes the buffer. For text "Print", 5 becomes 6, and
         ' the first 5 characters are returned. The second call's return value is not used.
-        intLength = SiYXnRTST(wnd, 14, 0, 0)
+        intLength = SendMessage(wnd, WM_GETTEXTLENGTH, 0, 0)
         intLength = intLength + 1
 
         strReturnValue = Space(intLength)
-        intWindowTextLength = SiYXnRTST(wnd, 13, intLength, strReturnValue)
+        intWindowTextLength = SendMessage(wnd, WM_GETTEXT, intLength, strReturnValue)
 
         MyGetWindowText = Microsoft.VisualBasic.Left(strReturnValue.ToString, intLength - 1)
 
@@ -447,15 +447,15 @@ Found:
     '*********************************************************************************************
     Private Sub RadianMax(ByVal Max As Single)
         Dim q, Max1, i As Single
-        ' Seconds are scaled by 1000 before being compared with differences of uq5lUilpM. For
+        ' Seconds are scaled by 1000 before being compared with differences of GetTickCount. For
         ' example, 1.5 gives 1500.
         Max1 = Max * 1000
-        q = uq5lUilpM()
-        i = uq5lUilpM()
+        q = GetTickCount()
+        i = GetTickCount()
         ' This busy wait keeps the UI responsive through DoEvents, but it can re-enter event
         ' handlers while waiting.
         While i - q < Max1
-            i = uq5lUilpM()
+            i = GetTickCount()
             Application.DoEvents()
         End While
     End Sub
@@ -557,7 +557,7 @@ Found:
         Dim intHeight As Integer
         Dim rct As New RECT
 
-        hWnd = TSkkfjJT9(Nothing, sSaveAsCaption)
+        hWnd = FindWindow(Nothing, sSaveAsCaption)
 
         If hWnd.ToInt32 Then
 
@@ -565,14 +565,14 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             ' Only windows of the standard dialog class "#32770" with the searched title are acted
             ' on.
             If strClass = "#32770" Then
-                Vr1paFXso(hWnd, rct)
+                GetWindowRect(hWnd, rct)
                 intHeight = rct.RIGHT - rct.LEFT
 
                 ' Above mode 9, only a dialog whose RIGHT minus LEFT equals 746 gets ESC.
@@ -587,7 +587,7 @@ Found:
 
                 Else
 
-                    COS6qTIWnL(hWnd, 16, 0, 0)
+                    PostMessage(hWnd, WM_CLOSE, 0, 0)
                 End If
 
             End If
@@ -601,7 +601,7 @@ Found:
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
 
-        hWnd = TSkkfjJT9(Nothing, sPrintCaption)
+        hWnd = FindWindow(Nothing, sPrintCaption)
 
         If hWnd.ToInt32 Then
 
@@ -610,13 +610,13 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             If strClass = "#32770" Then
 
-                COS6qTIWnL(hWnd, 16, 0, 0)
+                PostMessage(hWnd, WM_CLOSE, 0, 0)
 
 
             End If
@@ -643,7 +643,7 @@ Found:
         ' wait for Adobe dialog to come up
         Thread.Sleep(2000)
         Dim hWnd As IntPtr
-        hWnd = TSkkfjJT9("", Nothing)
+        hWnd = FindWindow("", Nothing)
 
         ' Only a positive handle is processed.
         If hWnd.ToInt32 > 0 Then GetAdobeWindowClass(hWnd)
@@ -665,7 +665,7 @@ Found:
 
         strReturnValue = Space(255)
 
-        intLength = wXn66CoQ2b(wnd, strReturnValue, intLength)
+        intLength = GetClassName(wnd, strReturnValue, intLength)
 
         strReturnValue = LCase(Microsoft.VisualBasic.Left(strReturnValue, intLength))
 
@@ -677,9 +677,9 @@ Found:
         GetAdobeWindowClass = MyGetWindowText(wnd)
 
         If strReturnValue = "" Or strReturnValue = "" Then
-            SiYXnRTST(wnd, 12, 0, "")
-            COS6qTIWnL(wnd, 256, 13, 0)
-            retVal = YXM6MPN1Xh(wnd, -1)
+            SendMessage(wnd, WM_SETTEXT, 0, "")
+            PostMessage(wnd, WM_KEYDOWN, 13, 0)
+            retVal = WaitForSingleObject(wnd, INFINITE)
             Exit Function
         End If
 
@@ -736,7 +736,7 @@ Found:
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
 
-        hWnd = TSkkfjJT9(Nothing, sDocPropertiesCaption)
+        hWnd = FindWindow(Nothing, sDocPropertiesCaption)
 
         If hWnd.ToInt32 Then
 
@@ -744,7 +744,7 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
@@ -765,7 +765,7 @@ Found:
 
         ' This uses the same title field as OnPrintTimerSaveAsTimer_Tick, so both act on the same
         ' dialog.
-        hWnd = TSkkfjJT9(Nothing, sSaveCaption)
+        hWnd = FindWindow(Nothing, sSaveCaption)
 
         If hWnd.ToInt32 Then
 
@@ -773,13 +773,13 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             If strClass = "#32770" Then
 
-                COS6qTIWnL(hWnd, 16, 0, 0)
+                PostMessage(hWnd, WM_CLOSE, 0, 0)
 
             End If
 
@@ -794,7 +794,7 @@ Found:
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
 
-        hWnd = TSkkfjJT9(Nothing, sSaveCaption)
+        hWnd = FindWindow(Nothing, sSaveCaption)
 
 
         If hWnd.ToInt32 Then
@@ -803,13 +803,13 @@ Found:
 
             strClass = Space(255)
 
-            intLength = wXn66CoQ2b(hWnd, strClass, intLength)
+            intLength = GetClassName(hWnd, strClass, intLength)
 
             strClass = strClass.Substring(0, intLength)
 
             If strClass = "#32770" Then
 
-                COS6qTIWnL(hWnd, 16, 0, 0)
+                PostMessage(hWnd, WM_CLOSE, 0, 0)
 
 
             End If

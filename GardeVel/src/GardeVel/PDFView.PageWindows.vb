@@ -19,13 +19,13 @@ Namespace GardeVel
             strFindWindow = vbNullString
             ' The three class names are tried in order and the first non-zero handle wins. Later
             ' names are searched only when earlier ones find nothing.
-            fhWnd = TSkkfjJT9(strFindWindow, ".A&crobat")
+            fhWnd = FindWindow(strFindWindow, ".A&crobat")
             If fhWnd.ToInt32 = 0 Then
                 strFindWindow = vbNullString
-                fhWnd = TSkkfjJT9(strFindWindow, ".B&rowseUIWndClass")
+                fhWnd = FindWindow(strFindWindow, ".B&rowseUIWndClass")
                 If fhWnd.ToInt32 = 0 Then
                     strFindWindow = vbNullString
-                    fhWnd = TSkkfjJT9(strFindWindow, "Acrobat:mainFrame")
+                    fhWnd = FindWindow(strFindWindow, "Acrobat:mainFrame")
                 End If
             End If
             If fhWnd.ToInt32 = 0 Then
@@ -34,8 +34,8 @@ Namespace GardeVel
             End If
             ' The result comes only from the second call; the first call's return value is
             ' overwritten.
-            ReturnValue = SiYXnRTST(fhWnd, 16, 0, CStr(0))
-            ReturnValue = SiYXnRTST(fhWnd, 2, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, WM_CLOSE, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, WM_DESTROY, 0, CStr(0))
             ' A zero return is reported as success.
             If ReturnValue = 0 Then
                 CloseAcrobat = True
@@ -53,22 +53,22 @@ Namespace GardeVel
             ' iReaderVersion picks the window name to search for; 6, 7 and 8 use the same one.
             Select Case iReaderVersion
                 Case 4
-                    fhWnd = TSkkfjJT9("ACROBAT READ", vbNullString)
+                    fhWnd = FindWindow("ACROBAT READ", vbNullString)
                 Case 5
-                    fhWnd = TSkkfjJT9("Reader:mainFrame", vbNullString)
+                    fhWnd = FindWindow("Reader:mainFrame", vbNullString)
                 Case 6, 7
-                    fhWnd = TSkkfjJT9("AcrobatSDIWindow", vbNullString)
+                    fhWnd = FindWindow("AcrobatSDIWindow", vbNullString)
                 Case 8
-                    fhWnd = TSkkfjJT9("AcrobatSDIWindow", vbNullString)
+                    fhWnd = FindWindow("AcrobatSDIWindow", vbNullString)
                 Case Else
-                    fhWnd = TSkkfjJT9("ACROREAD/AcrobatSDIWindow", vbNullString)
+                    fhWnd = FindWindow("ACROREAD/AcrobatSDIWindow", vbNullString)
             End Select
             If fhWnd.ToInt32 = 0 Then
                 CloseReader = False
                 Exit Function
             End If
-            ReturnValue = SiYXnRTST(fhWnd, 16, 0, CStr(0))
-            ReturnValue = SiYXnRTST(fhWnd, 2, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, WM_CLOSE, 0, CStr(0))
+            ReturnValue = SendMessage(fhWnd, WM_DESTROY, 0, CStr(0))
             ' Above 7, every process with this name is killed, not just the one owning the window
             ' found. This is reached only when a window was found.
             If iReaderVersion > 7 Then
@@ -122,7 +122,7 @@ Namespace GardeVel
             szClsName = Space(255)
             ' The result is trimmed to the returned length so the padding spaces are not compared
             ' against class names.
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
             SetStartPage = MyGetWindowText(hwnd)
@@ -154,7 +154,7 @@ Namespace GardeVel
             Dim i As Integer
             Dim strStartPage As String
             If szClsName = "AVL_AVPageView" Then
-                Vr1paFXso(hwnd, recRectangle)
+                GetWindowRect(hwnd, recRectangle)
                 i = recRectangle.RIGHT - recRectangle.LEFT
 
                 ' Only a window whose two rectangle fields differ by exactly 60 takes the start
@@ -163,29 +163,29 @@ Namespace GardeVel
                     strStartPage = CStr(StartPage)
                     ' The same three-call sequence is used in every branch that sets the page, and
                     ' each branch exits right after it, so at most one window per call is changed.
-                    SiYXnRTST(hwnd, 12, 0, strStartPage)
-                    COS6qTIWnL(hwnd, 256, 13, 0)
-                    i = YXM6MPN1Xh(hwnd, -1)
+                    SendMessage(hwnd, WM_SETTEXT, 0, strStartPage)
+                    PostMessage(hwnd, WM_KEYDOWN, 13, 0)
+                    i = WaitForSingleObject(hwnd, INFINITE)
                     Exit Function
                 End If
             ElseIf szClsName = "msctls_trackbar32" Then
                 If InStr(SetStartPage, "Document") <> 0 Then
                     strStartPage = CStr(StartPage)
-                    SiYXnRTST(hwnd, 12, 0, strStartPage)
-                    COS6qTIWnL(hwnd, 256, 13, 0)
-                    i = YXM6MPN1Xh(hwnd, -1)
+                    SendMessage(hwnd, WM_SETTEXT, 0, strStartPage)
+                    PostMessage(hwnd, WM_KEYDOWN, 13, 0)
+                    i = WaitForSingleObject(hwnd, INFINITE)
                     Exit Function
                 End If
             ElseIf szClsName = "msctls_statusbar32" OrElse szClsName = "AVL_AVRenderView" Then
                 If iReaderVersion = 8 Then
-                    Vr1paFXso(hwnd, recRectangle)
+                    GetWindowRect(hwnd, recRectangle)
                     i = recRectangle.RIGHT - recRectangle.LEFT
                     ' For 8 the accepted difference is 26 to 40 inclusive.
                     If i >= 26 AndAlso i <= 40 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, WM_SETTEXT, 0, strStartPage)
+                        PostMessage(hwnd, WM_KEYDOWN, 13, 0)
+                        i = WaitForSingleObject(hwnd, INFINITE)
                         Exit Function
                     End If
                 ElseIf iReaderVersion = 9 Then
@@ -195,9 +195,9 @@ Namespace GardeVel
                     j += 1
                     If j = 5 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, WM_SETTEXT, 0, strStartPage)
+                        PostMessage(hwnd, WM_KEYDOWN, 13, 0)
+                        i = WaitForSingleObject(hwnd, INFINITE)
                         j = 0
                         Exit Function
                     End If
@@ -207,18 +207,18 @@ Namespace GardeVel
                     j += 1
                     If j = 2 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, WM_SETTEXT, 0, strStartPage)
+                        PostMessage(hwnd, WM_KEYDOWN, 13, 0)
+                        i = WaitForSingleObject(hwnd, INFINITE)
                         j = 0
                         Exit Function
                     End If
                 Else
                     If InStr(1, SetStartPage, "PAGE_CAPTION", vbBinaryCompare) <> 0 Then
                         strStartPage = CStr(StartPage)
-                        SiYXnRTST(hwnd, 12, 0, strStartPage)
-                        COS6qTIWnL(hwnd, 256, 13, 0)
-                        i = YXM6MPN1Xh(hwnd, -1)
+                        SendMessage(hwnd, WM_SETTEXT, 0, strStartPage)
+                        PostMessage(hwnd, WM_KEYDOWN, 13, 0)
+                        i = WaitForSingleObject(hwnd, INFINITE)
                         Exit Function
                     End If
                 End If
@@ -264,7 +264,7 @@ Namespace GardeVel
             Dim hwndChild As IntPtr
 
             szClsName = Space(255)
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
             SetStartPageAtDot = MyGetWindowText(hwnd)
@@ -297,9 +297,9 @@ Namespace GardeVel
                 ' "Page 3 of 10".
                 If Strings.Right(SetStartPageAtDot, 1) = "." Then  'a problem in Acrobat 7 (heading with a "dot", 20080508)
                     Dim strStartPage As String = CStr(StartPage)
-                    SiYXnRTST(hwnd, 12, 0, strStartPage)
-                    COS6qTIWnL(hwnd, 256, 13, 0)
-                    i = YXM6MPN1Xh(hwnd, -1)
+                    SendMessage(hwnd, WM_SETTEXT, 0, strStartPage)
+                    PostMessage(hwnd, WM_KEYDOWN, 13, 0)
+                    i = WaitForSingleObject(hwnd, INFINITE)
                     Exit Function
                 End If
             End If
@@ -330,7 +330,7 @@ Namespace GardeVel
             Dim aryhwnds() As IntPtr
 
             szClsName = Space(255)
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
 
             EnableStatusWindows = MyGetWindowText(hwnd)
@@ -407,7 +407,7 @@ Namespace GardeVel
             Dim aryhwnds() As IntPtr
 
             szClsName = Space(255)
-            nameLen = wXn66CoQ2b(hwnd, szClsName, nameLen)
+            nameLen = GetClassName(hwnd, szClsName, nameLen)
             szClsName = Strings.Left(szClsName, nameLen)
             EnablePageWindows = MyGetWindowText(hwnd)
             Dim i As Integer

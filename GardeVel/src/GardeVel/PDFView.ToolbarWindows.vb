@@ -31,7 +31,7 @@ Namespace GardeVel
       length = 256
       className = Space(255)
       ' The returned length trims the padded buffer. A zero length leaves className empty.
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       ' The window's own text goes into the return value first because the tests below compare
@@ -55,7 +55,7 @@ Namespace GardeVel
       ' Values below 8 use the first pair of class and text tests, and 8 or above use the second.
       If iReaderVersion < 8 Then
         If className = StringData.StringTable.GetString(6174) And HideToolbarWindows = StringData.StringTable.GetString(6198) Then
-          COS6qTIWnL(hWnd, 16, 0, 0)
+          PostMessage(hWnd, WM_CLOSE, 0, 0)
         End If
         If className = StringData.StringTable.GetString(6220) And HideToolbarWindows = StringData.StringTable.GetString(6244) Then
           ' When disable is True, 0 is passed; when it is False, 1 is passed.
@@ -67,7 +67,7 @@ Namespace GardeVel
         End If
       Else
         If className = StringData.StringTable.GetString(6276) And HideToolbarWindows = StringData.StringTable.GetString(6300) Then
-          COS6qTIWnL(hWnd, 16, 0, 0)
+          PostMessage(hWnd, WM_CLOSE, 0, 0)
         End If
         If className = StringData.StringTable.GetString(6332) And HideToolbarWindows = StringData.StringTable.GetString(6356) Then
           If disable Then
@@ -113,7 +113,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       SetWindowEnabled = MyGetWindowText(hWnd)
@@ -172,7 +172,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       VBEnableToolbar = MyGetWindowText(hWnd)
@@ -217,14 +217,14 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       CloseWindowByCaption = MyGetWindowText(hWnd)
 
       ' The whole window text must equal caption. A matching window is not searched further.
       If className = StringData.StringTable.GetString(6622) AndAlso CloseWindowByCaption = caption Then
-        COS6qTIWnL(hWnd, 16, 0, 0)
+        PostMessage(hWnd, WM_CLOSE, 0, 0)
         Exit Function
       End If
 
@@ -265,7 +265,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       ArrangeViewerWindows = MyGetWindowText(hWnd)
@@ -294,24 +294,24 @@ Namespace GardeVel
         If iReaderVersion = 7 Then
           If done = False Then
             If ArrangeViewerWindows = StringData.StringTable.GetString(6838) Then
-              Vr1paFXso(hWnd, rect)
+              GetWindowRect(hWnd, rect)
               n = rect.Bottom - rect.TOP
               ' The message and the wait run only when the difference is non-zero. The wait result
               ' is not checked.
               If n <> 0 Then
-                COS6qTIWnL(hWnd, 256, 119, 0)
-                waitResult = YXM6MPN1Xh(hWnd, -1)
+                PostMessage(hWnd, WM_KEYDOWN, 119, 0)
+                waitResult = WaitForSingleObject(hWnd, INFINITE)
                 done = True
               End If
             End If
           End If
         Else
           If ArrangeViewerWindows = StringData.StringTable.GetString(6868) Or ArrangeViewerWindows = StringData.StringTable.GetString(6900) Then
-            Vr1paFXso(hWnd, rect)
+            GetWindowRect(hWnd, rect)
             n = rect.Bottom - rect.TOP
             If n <> 0 Then
-              COS6qTIWnL(hWnd, 256, 119, 0)
-              waitResult = YXM6MPN1Xh(hWnd, -1)
+              PostMessage(hWnd, WM_KEYDOWN, 119, 0)
+              waitResult = WaitForSingleObject(hWnd, INFINITE)
             End If
           End If
         End If
@@ -325,9 +325,9 @@ Namespace GardeVel
         End If
 
         If ArrangeViewerWindows = StringData.StringTable.GetString(6992) Or ArrangeViewerWindows = StringData.StringTable.GetString(7024) Or ArrangeViewerWindows = StringData.StringTable.GetString(7060) Then
-          COS6qTIWnL(hWnd, 16, 0, 0)
+          PostMessage(hWnd, WM_CLOSE, 0, 0)
         ElseIf iReaderVersion = 7 AndAlso ArrangeViewerWindows = StringData.StringTable.GetString(7098) Then
-          Vr1paFXso(hWnd, rect)
+          GetWindowRect(hWnd, rect)
           n = rect.RIGHT - rect.LEFT
           ' This 36 is the same value given to Toolbar's height above. n is reused to hold
           ' YnH6SF46SB's result.
@@ -372,7 +372,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       SendViewKeys = MyGetWindowText(hWnd)
@@ -469,7 +469,7 @@ Namespace GardeVel
 
       length = 256
       className = Space(255)
-      length = wXn66CoQ2b(hWnd, className, length)
+      length = GetClassName(hWnd, className, length)
       className = Strings.Left(className, length)
 
       ReadPageCount = MyGetWindowText(hWnd)
@@ -486,7 +486,7 @@ Namespace GardeVel
 
       If className = StringData.StringTable.GetString(7574) OrElse className = StringData.StringTable.GetString(7586) Then
         If iReaderVersion > 7 Then
-          Vr1paFXso(hWnd, rect)
+          GetWindowRect(hWnd, rect)
           n = rect.RIGHT - rect.LEFT
           ' The text is taken as the count only if the difference is 26 to 40 inclusive. For
           ' example, 30 qualifies and 41 does not.
