@@ -731,7 +731,7 @@ Found:
         End If
     End Sub
 
-    Private Sub OnEscapeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
+    Private Sub OnDocumentPropertiesTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
         Dim strClass As String
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
@@ -763,7 +763,7 @@ Found:
         Dim intLength As Integer = 0
         Dim hWnd As IntPtr
 
-        ' This uses the same title field as OnPrintTimerSaveAsTimer_Tick, so both act on the same
+        ' This uses the same title field as OnSaveTimer_Tick, so both act on the same
         ' dialog.
         hWnd = FindWindow(Nothing, sSaveCaption)
 
@@ -788,7 +788,7 @@ Found:
     End Sub
 
 
-    Private Sub OnPrintTimerSaveAsTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
+    Private Sub OnSaveTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
 
         Dim strClass As String
         Dim intLength As Integer = 0

@@ -47,9 +47,9 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        ' The wait, when isNetVer returns True, always runs before the call, so the command is
+        ' The wait, when _is_document_processing is True, always runs before the call, so the command is
         ' sent only after WaitforResponse returns.
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' Reading Handle makes Windows Forms create the control's window handle if it does not
@@ -65,7 +65,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' Pairs with DisableFileToolbar and clears the same flag.
@@ -78,7 +78,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' Close calls take no state argument. In this region no Open method resets a Close flag
@@ -92,7 +92,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3256))
@@ -104,7 +104,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3268))
@@ -116,7 +116,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3280))
@@ -128,7 +128,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' The Close result is ignored here too, so the width nudge and the flag run whether or not
@@ -151,7 +151,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3304))
@@ -163,7 +163,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3332))
@@ -175,7 +175,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' The disable call passes 0 and the enable call passes 1. The same flag pairs
@@ -190,7 +190,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3392))
@@ -202,7 +202,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3416))
@@ -214,7 +214,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3440))
@@ -226,7 +226,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3466))
@@ -238,7 +238,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3486))
@@ -250,7 +250,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' The string argument differs from the Enable and Close calls for this toolbar, so the
@@ -264,7 +264,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3538))
@@ -276,7 +276,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3578))
@@ -288,7 +288,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = CloseWindowByCaption(Handle, StringData.StringTable.GetString(3618))
@@ -300,7 +300,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' Among the methods shown, only this one sets its flag, and no Enable counterpart exists
@@ -314,7 +314,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' The Disable and Enable flag for this toolbar is kept apart from the flag written by
@@ -328,7 +328,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3716))
@@ -340,7 +340,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 0, StringData.StringTable.GetString(3744))
@@ -352,7 +352,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3780))
@@ -364,7 +364,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         ' The Disable flag here is separate from the flag set by CloseDocumentOptionsToolbar.
@@ -377,7 +377,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim res As String
         Dim retval As Integer
-        If isNetVer() = True Then
+        If _is_document_processing Then
             Call WaitforResponse()
         End If
         retval = VBEnableToolbar(Handle, 1, StringData.StringTable.GetString(3852))

@@ -36,7 +36,7 @@ Partial Public Class PDFView
     ''' When True, each individual toolbar method waits for IsDocumentReady before acting.
     ''' EnableToolbar and CloseToolbar clear it while they run their batch of calls.
     ''' </summary>
-    Private Property isNetVer As Boolean
+    Dim _is_document_processing As Boolean
 
     ''' <summary>
     ''' The toolbar names that the Enable, Disable and Close methods below pass to the walkers.
@@ -66,7 +66,7 @@ Partial Public Class PDFView
         ' over from an earlier signal cannot end the wait. DoEvents keeps the message loop running
         ' so IsDocumentReady can be set, and the method does not return until it is. The flag is
         ' cleared again afterwards so the next wait also starts from False.
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -88,7 +88,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -109,7 +109,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -129,7 +129,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -148,7 +148,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -168,7 +168,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -187,7 +187,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -207,7 +207,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -225,7 +225,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -245,7 +245,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -263,7 +263,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -283,7 +283,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -301,7 +301,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -325,7 +325,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -345,7 +345,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -365,7 +365,7 @@ Partial Public Class PDFView
         On Error Resume Next
         Dim strStatus As String
 
-        If isNetVer Then
+        If _is_document_processing Then
             'Program enters a loop which waits for the control to finish loading the PDF document.
             modGlobals.IsDocumentReady = False
             Do Until modGlobals.IsDocumentReady
@@ -500,7 +500,7 @@ Partial Public Class PDFView
         If m_IsNewVersion Then
             ' Cleared so each Enable call below skips its own wait, because the wait above has
             ' already run.
-            isNetVer = False
+            _is_document_processing = False
             EnableCommentAndMarkupToolbar()
             EnableFileToolbar()
             EnableFindToolbar()
@@ -512,7 +512,7 @@ Partial Public Class PDFView
             EnableZoomToolbar()
             m_InitialToolbarDisabled = False
             ' Set to True here whatever it held before the call.
-            isNetVer = True
+            _is_document_processing = True
         Else
             Dim lngResult As Integer = CInt(SetWindowEnabled(Me.Handle, 1))
             m_InitialToolbarDisabled = False
@@ -535,7 +535,7 @@ Partial Public Class PDFView
 
         If m_IsNewVersion Then
             ' Cleared so each Close call below skips its own wait.
-            isNetVer = False
+            _is_document_processing = False
             CloseCommentAndMarkupToolbar()
             CloseFileToolbar()
             CloseFindToolbar()
@@ -552,7 +552,7 @@ Partial Public Class PDFView
             PdfBrowser.Width = x + 1
             PdfBrowser.Width = x
             m_InitialToolbarClosed = True
-            isNetVer = True
+            _is_document_processing = True
         Else
             done = False
             Dim lngResult As Integer = CInt(ArrangeViewerWindows(Me.Handle))
