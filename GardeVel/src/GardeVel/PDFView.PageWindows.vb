@@ -2,11 +2,6 @@ Namespace GardeVel
     Partial Public Class PDFView
         Inherits UserControl
 
-        ''' <summary>
-        ''' This field is compared against values 1 to 11 to choose the version-specific branches
-        ''' below.
-        ''' </summary>
-        Private znWqnVivB9 As Short
         Private YysqsCl9B6 As Boolean
         Private j As Byte
         Private k As Byte

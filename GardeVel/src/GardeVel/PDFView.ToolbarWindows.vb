@@ -2,11 +2,6 @@ Namespace GardeVel
   Partial Public Class PDFView
     Inherits UserControl
 
-    ''' <summary>
-    ''' ReadPageCount writes the parsed page count here. The value is left unchanged when no window
-    ''' qualifies or the conversion fails.
-    ''' </summary>
-    Private LWr6YrfLFF As Integer
     Private GZTqR0NupA As Boolean
     ''' <summary>
     ''' Set once ArrangeViewerWindows has laid the toolbar strip or sent its key in mode 7; cleared

@@ -52,6 +52,10 @@ Partial Public Class PDFView
     Private sSaveCaption As String
     Private sSaveAsCaption As String
     Private sDocPropertiesCaption As String
+    ''' <summary>
+    ''' This field is compared against values 1 to 11 to choose the version-specific branches
+    ''' below.
+    ''' </summary>
     Private iReaderVersion As Short
     Private sTempFile As String
     Private sValue1 As String
@@ -62,6 +66,10 @@ Partial Public Class PDFView
     Private bFlag39 As Boolean
     Private m_Path As String
     Private m_TempOpenFile As String
+    ''' <summary>
+    ''' ReadPageCount writes the parsed page count here. The value is left unchanged when no window
+    ''' qualifies or the conversion fails.
+    ''' </summary>
     Private m_TotalPDFPages As Integer
     Private m_IsNewVersion As Boolean
     Private m_InitialToolbarDisabled As Boolean
